@@ -457,6 +457,7 @@ Public Class FormularioPrincipal
                 itemVerificar = listaItems.Item(0)
                 Dim tituloVentana As String = "Verificacion de " + itemVerificar.Text
                 dgVerificar = New DialogoVerificacion(tituloVentana, ExpTree1.SelectedItem.Path + "\" + itemVerificar.Text)
+                dgVerificar.ShowDialog()
             Else
                 textoEstado.Text = "Verificando Archivos"
                 progreso.Maximum = listaItems.Count

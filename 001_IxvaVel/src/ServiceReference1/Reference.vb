@@ -20,7 +20,7 @@ Namespace ServiceReference1
         ''' apart. ReplyAction "*" accepts a reply carrying any action.
         ''' </summary>
         <System.ServiceModel.OperationContractAttribute(Action:="https://ra.certservice.example/test/WebService/soap-server_new.php#Certificados", ReplyAction:="*")>  _
-        Function Certificados(ByVal request As IxvaVel.ServiceReference1.CertificadosRequest) As IxvaVel.ServiceReference1.CertificadosResponse
+        Function Certificados(ByVal request As ZenreFen.ServiceReference1.CertificadosRequest) As ZenreFen.ServiceReference1.CertificadosResponse
     End Interface
     
     <System.CodeDom.Compiler.GeneratedCodeAttribute("System.ServiceModel", "4.0.0.0"),  _
@@ -34,7 +34,7 @@ Namespace ServiceReference1
         ''' </summary>
         <System.ServiceModel.OperationContractAttribute(Action:="https://ra.certservice.example/test/WebService/soap-server_new.php#CertificateVinculacionE"& _ 
             "mpresa", ReplyAction:="*")>  _
-        Function CertificateVinculacionEmpresa(ByVal request As IxvaVel.ServiceReference1.CertificateVinculacionEmpresaRequest) As IxvaVel.ServiceReference1.CertificateVinculacionEmpresaResponse
+        Function CertificateVinculacionEmpresa(ByVal request As ZenreFen.ServiceReference1.CertificateVinculacionEmpresaRequest) As ZenreFen.ServiceReference1.CertificateVinculacionEmpresaResponse
     End Interface
     
     <System.CodeDom.Compiler.GeneratedCodeAttribute("System.ServiceModel", "4.0.0.0"),  _
@@ -42,7 +42,7 @@ Namespace ServiceReference1
     Public Interface ConsultarCertPortType
         
         <System.ServiceModel.OperationContractAttribute(Action:="https://ra.certservice.example/test/WebService/soap-server_new.php#ConsultarCert", ReplyAction:="*")>  _
-        Function ConsultarCert(ByVal request As IxvaVel.ServiceReference1.ConsultarCertRequest) As IxvaVel.ServiceReference1.ConsultarCertResponse
+        Function ConsultarCert(ByVal request As ZenreFen.ServiceReference1.ConsultarCertRequest) As ZenreFen.ServiceReference1.ConsultarCertResponse
     End Interface
     
     <System.CodeDom.Compiler.GeneratedCodeAttribute("System.ServiceModel", "4.0.0.0"),  _
@@ -50,7 +50,7 @@ Namespace ServiceReference1
     Public Interface ConsultarSolicitudPortType
         
         <System.ServiceModel.OperationContractAttribute(Action:="https://ra.certservice.example/test/WebService/soap-server_new.php#ConsultarSolicitud", ReplyAction:="*")>  _
-        Function ConsultarSolicitud(ByVal request As IxvaVel.ServiceReference1.ConsultarSolicitudRequest) As IxvaVel.ServiceReference1.ConsultarSolicitudResponse
+        Function ConsultarSolicitud(ByVal request As ZenreFen.ServiceReference1.ConsultarSolicitudRequest) As ZenreFen.ServiceReference1.ConsultarSolicitudResponse
     End Interface
     
     <System.CodeDom.Compiler.GeneratedCodeAttribute("System.ServiceModel", "4.0.0.0"),  _
@@ -58,7 +58,7 @@ Namespace ServiceReference1
     Public Interface DepartamentoPortType
         
         <System.ServiceModel.OperationContractAttribute(Action:="https://ra.certservice.example/test/WebService/soap-server_new.php#Departamento", ReplyAction:="*")>  _
-        Function Departamento(ByVal request As IxvaVel.ServiceReference1.DepartamentoRequest) As IxvaVel.ServiceReference1.DepartamentoResponse
+        Function Departamento(ByVal request As ZenreFen.ServiceReference1.DepartamentoRequest) As ZenreFen.ServiceReference1.DepartamentoResponse
     End Interface
     
     <System.CodeDom.Compiler.GeneratedCodeAttribute("System.ServiceModel", "4.0.0.0"),  _
@@ -66,7 +66,7 @@ Namespace ServiceReference1
     Public Interface FirmarOTPPortType
         
         <System.ServiceModel.OperationContractAttribute(Action:="https://ra.certservice.example/test/WebService/soap-server_new.php#FirmarOTP", ReplyAction:="*")>  _
-        Function FirmarOTP(ByVal request As IxvaVel.ServiceReference1.FirmarOTPRequest) As IxvaVel.ServiceReference1.FirmarOTPResponse
+        Function FirmarOTP(ByVal request As ZenreFen.ServiceReference1.FirmarOTPRequest) As ZenreFen.ServiceReference1.FirmarOTPResponse
     End Interface
     
     <System.CodeDom.Compiler.GeneratedCodeAttribute("System.ServiceModel", "4.0.0.0"),  _
@@ -74,7 +74,7 @@ Namespace ServiceReference1
     Public Interface FirmarPortType
         
         <System.ServiceModel.OperationContractAttribute(Action:="https://ra.certservice.example/test/WebService/soap-server_new.php#Firmar", ReplyAction:="*")>  _
-        Function Firmar(ByVal request As IxvaVel.ServiceReference1.FirmarRequest) As IxvaVel.ServiceReference1.FirmarResponse
+        Function Firmar(ByVal request As ZenreFen.ServiceReference1.FirmarRequest) As ZenreFen.ServiceReference1.FirmarResponse
     End Interface
     
     <System.CodeDom.Compiler.GeneratedCodeAttribute("System.ServiceModel", "4.0.0.0"),  _
@@ -82,7 +82,7 @@ Namespace ServiceReference1
     Public Interface InvalidarOTPPortType
         
         <System.ServiceModel.OperationContractAttribute(Action:="https://ra.certservice.example/test/WebService/soap-server_new.php#InvalidarOTP", ReplyAction:="*")>  _
-        Function InvalidarOTP(ByVal request As IxvaVel.ServiceReference1.InvalidarOTPRequest) As IxvaVel.ServiceReference1.InvalidarOTPResponse
+        Function InvalidarOTP(ByVal request As ZenreFen.ServiceReference1.InvalidarOTPRequest) As ZenreFen.ServiceReference1.InvalidarOTPResponse
     End Interface
     
     <System.CodeDom.Compiler.GeneratedCodeAttribute("System.ServiceModel", "4.0.0.0"),  _
@@ -90,7 +90,7 @@ Namespace ServiceReference1
     Public Interface LoginPortType
         
         <System.ServiceModel.OperationContractAttribute(Action:="https://ra.certservice.example/test/WebService/soap-server_new.php#Login", ReplyAction:="*")>  _
-        Function Login(ByVal request As IxvaVel.ServiceReference1.LoginRequest) As IxvaVel.ServiceReference1.LoginResponse
+        Function Login(ByVal request As ZenreFen.ServiceReference1.LoginRequest) As ZenreFen.ServiceReference1.LoginResponse
     End Interface
     
     <System.CodeDom.Compiler.GeneratedCodeAttribute("System.ServiceModel", "4.0.0.0"),  _
@@ -98,7 +98,7 @@ Namespace ServiceReference1
     Public Interface MunicipioPortType
         
         <System.ServiceModel.OperationContractAttribute(Action:="https://ra.certservice.example/test/WebService/soap-server_new.php#Municipio", ReplyAction:="*")>  _
-        Function Municipio(ByVal request As IxvaVel.ServiceReference1.MunicipioRequest) As IxvaVel.ServiceReference1.MunicipioResponse
+        Function Municipio(ByVal request As ZenreFen.ServiceReference1.MunicipioRequest) As ZenreFen.ServiceReference1.MunicipioResponse
     End Interface
     
     <System.CodeDom.Compiler.GeneratedCodeAttribute("System.ServiceModel", "4.0.0.0"),  _
@@ -106,7 +106,7 @@ Namespace ServiceReference1
     Public Interface TiempoUsoOTPPortType
         
         <System.ServiceModel.OperationContractAttribute(Action:="https://ra.certservice.example/test/WebService/soap-server_new.php#TiempoUsoOTP", ReplyAction:="*")>  _
-        Function TiempoUsoOTP(ByVal request As IxvaVel.ServiceReference1.TiempoUsoOTPRequest) As IxvaVel.ServiceReference1.TiempoUsoOTPResponse
+        Function TiempoUsoOTP(ByVal request As ZenreFen.ServiceReference1.TiempoUsoOTPRequest) As ZenreFen.ServiceReference1.TiempoUsoOTPResponse
     End Interface
     
     <System.CodeDom.Compiler.GeneratedCodeAttribute("System.ServiceModel", "4.0.0.0"),  _
@@ -114,7 +114,7 @@ Namespace ServiceReference1
     Public Interface VerificarFirmaPortType
         
         <System.ServiceModel.OperationContractAttribute(Action:="https://ra.certservice.example/test/WebService/soap-server_new.php#VerificarFirma", ReplyAction:="*")>  _
-        Function VerificarFirma(ByVal request As IxvaVel.ServiceReference1.VerificarFirmaRequest) As IxvaVel.ServiceReference1.VerificarFirmaResponse
+        Function VerificarFirma(ByVal request As ZenreFen.ServiceReference1.VerificarFirmaRequest) As ZenreFen.ServiceReference1.VerificarFirmaResponse
     End Interface
     
 End Namespace

@@ -404,7 +404,6 @@ namespace TorbeZa
             }
 
             SmtpClient smtpClient = new SmtpClient();
-            smtpClient.UseDefaultCredentials = true;
             smtpClient.Credentials = new NetworkCredential(userName, userPassword);
             smtpClient.Port = clientPort;
             smtpClient.Host = clientHost;

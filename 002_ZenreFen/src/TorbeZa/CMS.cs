@@ -1,4 +1,3 @@
-using Microsoft.Web.Services3;
 using Org.BouncyCastle.Asn1;
 using Org.BouncyCastle.Asn1.Cms;
 using Org.BouncyCastle.Asn1.Pkcs;
@@ -17,6 +16,8 @@ using System.Runtime.InteropServices;
 using System.Security;
 using System.Security.Cryptography;
 using System.Security.Cryptography.Pkcs;
+using SignerInfo = System.Security.Cryptography.Pkcs.SignerInfo;
+using ContentInfo = System.Security.Cryptography.Pkcs.ContentInfo;
 using System.Security.Cryptography.X509Certificates;
 using System.Security.Cryptography.Xml;
 using System.Threading;
@@ -434,7 +435,7 @@ namespace TorbeZa
                             Console.WriteLine("Error: " + e.Message);
                             return RESULTADO_VERIFICACION.TIMESTAMP_ERROR_DE_VALIDACION;
                         }
-                        string algoritmoMessageImprint = ts.TimeStampInfo.TstInfo.MessageImprint.HashAlgorithm.ObjectID.Id;
+                        string algoritmoMessageImprint = ts.TimeStampInfo.TstInfo.MessageImprint.HashAlgorithm.Algorithm.Id;
                         string msGenretVer;
                         if (algoritmoMessageImprint == Org.BouncyCastle.Tsp.TspAlgorithms.Sha1) msGenretVer = "SHA1";
                         else if (algoritmoMessageImprint == Org.BouncyCastle.Tsp.TspAlgorithms.MD5) msGenretVer = "MD5";
@@ -599,7 +600,7 @@ namespace TorbeZa
                 if (tsaURL == null || tsaURL == "") return resultado;
                 // Agregar el timestamp
                 CmsSignedData sd = new CmsSignedData(resultado);
-                ArrayList signerStore = new ArrayList();
+                List<SignerInformation> signerStore = new List<SignerInformation>();
                 var signersWithTs = sd.GetSignerInfos().GetSigners();
                 foreach (SignerInformation signer in signersWithTs)
                 {
@@ -607,11 +608,11 @@ namespace TorbeZa
                     System.Security.Cryptography.SHA1 sha = new System.Security.Cryptography.SHA1CryptoServiceProvider();
                     byte[] shaSigned = sha.ComputeHash(signature);
                     byte[] timestamp = getTimestampToken(shaSigned, tsaURL, tsaUsuario, tsaContraseña);
-                    Hashtable signedAttributes = new Hashtable();
+                    Dictionary<DerObjectIdentifier, object> signedAttributes = new Dictionary<DerObjectIdentifier, object>();
                     Org.BouncyCastle.Asn1.Asn1Object token2 = new Org.BouncyCastle.Asn1.Asn1InputStream(timestamp).ReadObject();
                     Org.BouncyCastle.Asn1.DerSet tokenSet = new Org.BouncyCastle.Asn1.DerSet(token2);
                     Org.BouncyCastle.Asn1.Cms.Attribute att = new Org.BouncyCastle.Asn1.Cms.Attribute(new DerObjectIdentifier(ID_TIME_STAMP_TOKEN), tokenSet);
-                    signedAttributes.Add(ID_TIME_STAMP_TOKEN, att);          
+                    signedAttributes.Add(new DerObjectIdentifier(ID_TIME_STAMP_TOKEN), att);          
                     Org.BouncyCastle.Asn1.Cms.AttributeTable attTable = new Org.BouncyCastle.Asn1.Cms.AttributeTable(signedAttributes);
                     signerStore.Add(Org.BouncyCastle.Cms.SignerInformation.ReplaceUnsignedAttributes(signer, attTable));
                 }
@@ -642,18 +643,18 @@ namespace TorbeZa
             appearance.Reason = "Firma Digital";
             appearance.Location = "Colombia";
             appearance.Acro6Layers = true;
-            PdfSignature dic = new PdfSignature(PdfName.ADOBE_PPKMS, PdfName.ADBE_PKCS7_SHA1);
+            PdfSignature dic = new PdfSignature(PdfName.AdobePpkms, PdfName.AdbePkcs7Sha1);
             dic.Date = new PdfDate(appearance.SignDate);
             if (certificado != null)
             {
-                dic.Name = PdfPKCS7.GetSubjectFields(cadena[0]).GetField("CN");
+                dic.Name = PdfPkcs7.GetSubjectFields(cadena[0]).GetField("CN");
             }
             dic.Reason = appearance.Reason;
             dic.Location = appearance.Location;
             appearance.CryptoDictionary = dic;
             int contentEstimated = 15000;
-            Dictionary<PdfName, int> exc = new Dictionary<PdfName, int>();
-            exc.Add(PdfName.CONTENTS, contentEstimated * 2 + 4);
+            System.util.NullValueDictionary<PdfName, int> exc = new System.util.NullValueDictionary<PdfName, int>();
+            exc.Add(PdfName.Contents, contentEstimated * 2 + 4);
             appearance.PreClose(exc);
 
             return appearance;
@@ -666,7 +667,7 @@ namespace TorbeZa
                 byte[] paddedSig = new byte[contentEstimated + 1];
                 PdfDictionary dic = new PdfDictionary();
                 Array.Copy(firmaPlana, 0, paddedSig, 0, firmaPlana.Length);
-                dic.Put(PdfName.CONTENTS, new PdfString(paddedSig).SetHexWriting(true));
+                dic.Put(PdfName.Contents, new PdfString(paddedSig).SetHexWriting(true));
                 appearance.Close(dic);
             }
             finally
@@ -678,7 +679,7 @@ namespace TorbeZa
         public void firmarPdf(X509Certificate2 certificado, Stream streamSalida, string tsaUrl, string tsaUsuario, string tsaContraseña)
         {
             PdfSignatureAppearance appearance = iniciarFirmaPdf(certificado, streamSalida);
-            CMS cms = new CMS(new MemoryStream(getSha1(appearance.GetRangeStream())));
+            CMS cms = new CMS(new MemoryStream(getSha1(appearance.RangeStream)));
             MemoryStream streamfirmaPlana = new MemoryStream();
             cms.firmar(certificado,streamfirmaPlana,tsaUrl,tsaUsuario,tsaContraseña,true);
             finalizarFirmaPdf(appearance, streamfirmaPlana.ToArray(), streamSalida);
@@ -686,13 +687,13 @@ namespace TorbeZa
         public void firmarPdf(ISignerWebService webService, String usuario, String password, Stream streamSalida)
         {
             PdfSignatureAppearance appearance = iniciarFirmaPdf(null, streamSalida);
-            string firma = webService.firmarConCertificadoCustodiado(usuario, password, Convert.ToBase64String(getSha1(appearance.GetRangeStream())));
+            string firma = webService.firmarConCertificadoCustodiado(usuario, password, Convert.ToBase64String(getSha1(appearance.RangeStream)));
             finalizarFirmaPdf(appearance, Convert.FromBase64String(firma), streamSalida);
         }
         public void firmarPdf(ISignerWebService webService, String usuario, String password, int otp, Stream streamSalida)
         {
             PdfSignatureAppearance appearance = iniciarFirmaPdf(null, streamSalida);
-            string firma = webService.firmarConCertificadoCustodiado(usuario, password,otp, Convert.ToBase64String(getSha1(appearance.GetRangeStream())));
+            string firma = webService.firmarConCertificadoCustodiado(usuario, password,otp, Convert.ToBase64String(getSha1(appearance.RangeStream)));
             finalizarFirmaPdf(appearance, Convert.FromBase64String(firma), streamSalida);
         }
         private byte[] getSha1(Stream s)
@@ -744,7 +745,10 @@ namespace TorbeZa
             }
             // canonicalize the composed element
             XmlDsigC14NTransform canonicalizer = new XmlDsigC14NTransform(false);
-            canonicalizer.LoadInput(composedElement.ChildNodes);
+            XmlDocument composedDoc = new XmlDocument();
+            composedDoc.PreserveWhitespace = true;
+            composedDoc.LoadXml(composedElement.OuterXml);
+            canonicalizer.LoadInput(composedDoc.SelectNodes("/*/descendant::node()|/*/descendant::*/@*"));
             Stream canonical = (Stream)canonicalizer.GetOutput(typeof(Stream));
             // compute hash over canonical element
             SHA1 sha1 = new SHA1Managed();

@@ -232,6 +232,7 @@ namespace TorbeZa
         );
         public const int X509_ASN_ENCODING = 0x00000001;
         public const int PKCS_7_ASN_ENCODING = 0x00010000;
+        public const int PKCS_7_OR_X509_ASN_ENCODING = X509_ASN_ENCODING | PKCS_7_ASN_ENCODING;
         public const int CMSG_SIGNED = 2;
         public const int CMSG_DETACHED_FLAG = 4;
         public const int CERT_QUERY_OBJECT_FILE = 0x00000001;

@@ -5,6 +5,187 @@ namespace ZenreFen.ServiceReference1 {
     using System.CodeDom.Compiler;
     using System.ComponentModel;
     [DebuggerStepThroughAttribute()]
+    [EditorBrowsableAttribute(EditorBrowsableState.Advanced)]
+    [GeneratedCodeAttribute("System.ServiceModel", "4.0.0.0")]
+    [MessageContractAttribute(WrapperName="CertificadosRequest", WrapperNamespace="http://www.firmas.example/", IsWrapped=true)]
+    public class CertificadosRequest {
+        
+        public CertificadosRequest() {
+        }
+    }
+    
+    [DebuggerStepThroughAttribute()]
+    [EditorBrowsableAttribute(EditorBrowsableState.Advanced)]
+    [GeneratedCodeAttribute("System.ServiceModel", "4.0.0.0")]
+    [MessageContractAttribute(WrapperName="CertificadosResponse", WrapperNamespace="http://www.firmas.example/", IsWrapped=true)]
+    public class CertificadosResponse {
+        
+        [MessageBodyMemberAttribute(Namespace="http://www.firmas.example/", Order=0)]
+        public int estado;
+        
+        [MessageBodyMemberAttribute(Namespace="http://www.firmas.example/", Order=1)]
+        public string mensaje;
+        
+        public CertificadosResponse() {
+        }
+        
+        public CertificadosResponse(int estado, string mensaje) {
+            this.estado = estado;
+            this.mensaje = mensaje;
+        }
+    }
+    
+    [DebuggerStepThroughAttribute()]
+    [EditorBrowsableAttribute(EditorBrowsableState.Advanced)]
+    [GeneratedCodeAttribute("System.ServiceModel", "4.0.0.0")]
+    [MessageContractAttribute(WrapperName="CertificateVinculacionEmpresaRequest", WrapperNamespace="http://www.firmas.example/", IsWrapped=true)]
+    public class CertificateVinculacionEmpresaRequest {
+        
+        [MessageBodyMemberAttribute(Namespace="http://www.firmas.example/", Order=0)]
+        public int tipoCert;
+        
+        [MessageBodyMemberAttribute(Namespace="http://www.firmas.example/", Order=1)]
+        public int tipoDoc;
+        
+        [MessageBodyMemberAttribute(Namespace="http://www.firmas.example/", Order=2)]
+        public string documento;
+        
+        [MessageBodyMemberAttribute(Namespace="http://www.firmas.example/", Order=3)]
+        public string nombres;
+        
+        [MessageBodyMemberAttribute(Namespace="http://www.firmas.example/", Order=4)]
+        public string apellidos;
+        
+        [MessageBodyMemberAttribute(Namespace="http://www.firmas.example/", Order=5)]
+        public int municipio;
+        
+        [MessageBodyMemberAttribute(Namespace="http://www.firmas.example/", Order=6)]
+        public string direccion;
+        
+        [MessageBodyMemberAttribute(Namespace="http://www.firmas.example/", Order=7)]
+        public string email;
+        
+        [MessageBodyMemberAttribute(Namespace="http://www.firmas.example/", Order=8)]
+        public string emailEnt;
+        
+        [MessageBodyMemberAttribute(Namespace="http://www.firmas.example/", Order=9)]
+        public string telefono;
+        
+        [MessageBodyMemberAttribute(Namespace="http://www.firmas.example/", Order=10)]
+        public string celular;
+        
+        [MessageBodyMemberAttribute(Namespace="http://www.firmas.example/", Order=11)]
+        public string ocupacion;
+        
+        [MessageBodyMemberAttribute(Namespace="http://www.firmas.example/", Order=12)]
+        public int tipoDocEnt;
+        
+        [MessageBodyMemberAttribute(Namespace="http://www.firmas.example/", Order=13)]
+        public string documentoEnt;
+        
+        [MessageBodyMemberAttribute(Namespace="http://www.firmas.example/", Order=14)]
+        public string razonsocial;
+        
+        [MessageBodyMemberAttribute(Namespace="http://www.firmas.example/", Order=15)]
+        public int municipioEnt;
+        
+        [MessageBodyMemberAttribute(Namespace="http://www.firmas.example/", Order=16)]
+        public string direccionEnt;
+        
+        [MessageBodyMemberAttribute(Namespace="http://www.firmas.example/", Order=17)]
+        public string cargo;
+        
+        [MessageBodyMemberAttribute(Namespace="http://www.firmas.example/", Order=18)]
+        public string unidadOrganizacional;
+        
+        [MessageBodyMemberAttribute(Namespace="http://www.firmas.example/", Order=19)]
+        public string fechaCert;
+        
+        [MessageBodyMemberAttribute(Namespace="http://www.firmas.example/", Order=20)]
+        public int formato;
+        
+        [MessageBodyMemberAttribute(Namespace="http://www.firmas.example/", Order=21)]
+        public int vigenciaCert;
+        
+        [MessageBodyMemberAttribute(Namespace="http://www.firmas.example/", Order=22)]
+        public string testigo;
+        
+        [MessageBodyMemberAttribute(Namespace="http://www.firmas.example/", Order=23)]
+        public string foto;
+        
+        [MessageBodyMemberAttribute(Namespace="http://www.firmas.example/", Order=24)]
+        public string pin;
+        
+        [MessageBodyMemberAttribute(Namespace="http://www.firmas.example/", Order=25)]
+        public string pkcs10;
+        
+        [MessageBodyMemberAttribute(Namespace="http://www.firmas.example/", Order=26)]
+        public string soporte;
+        
+        [MessageBodyMemberAttribute(Namespace="http://www.firmas.example/", Order=27)]
+        public string verific_doc;
+        
+        [MessageBodyMemberAttribute(Namespace="http://www.firmas.example/", Order=28)]
+        public string plantillaHuella;
+        
+        public CertificateVinculacionEmpresaRequest() {
+        }
+        
+        public CertificateVinculacionEmpresaRequest(int tipoCert, int tipoDoc, string documento, string nombres, string apellidos, int municipio, string direccion, string email, string emailEnt, string telefono, string celular, string ocupacion, int tipoDocEnt, string documentoEnt, string razonsocial, int municipioEnt, string direccionEnt, string cargo, string unidadOrganizacional, string fechaCert, int formato, int vigenciaCert, string testigo, string foto, string pin, string pkcs10, string soporte, string verific_doc, string plantillaHuella) {
+            this.tipoCert = tipoCert;
+            this.tipoDoc = tipoDoc;
+            this.documento = documento;
+            this.nombres = nombres;
+            this.apellidos = apellidos;
+            this.municipio = municipio;
+            this.direccion = direccion;
+            this.email = email;
+            this.emailEnt = emailEnt;
+            this.telefono = telefono;
+            this.celular = celular;
+            this.ocupacion = ocupacion;
+            this.tipoDocEnt = tipoDocEnt;
+            this.documentoEnt = documentoEnt;
+            this.razonsocial = razonsocial;
+            this.municipioEnt = municipioEnt;
+            this.direccionEnt = direccionEnt;
+            this.cargo = cargo;
+            this.unidadOrganizacional = unidadOrganizacional;
+            this.fechaCert = fechaCert;
+            this.formato = formato;
+            this.vigenciaCert = vigenciaCert;
+            this.testigo = testigo;
+            this.foto = foto;
+            this.pin = pin;
+            this.pkcs10 = pkcs10;
+            this.soporte = soporte;
+            this.verific_doc = verific_doc;
+            this.plantillaHuella = plantillaHuella;
+        }
+    }
+    
+    [DebuggerStepThroughAttribute()]
+    [EditorBrowsableAttribute(EditorBrowsableState.Advanced)]
+    [GeneratedCodeAttribute("System.ServiceModel", "4.0.0.0")]
+    [MessageContractAttribute(WrapperName="CertificateVinculacionEmpresaResponse", WrapperNamespace="http://www.firmas.example/", IsWrapped=true)]
+    public class CertificateVinculacionEmpresaResponse {
+        
+        [MessageBodyMemberAttribute(Namespace="http://www.firmas.example/", Order=0)]
+        public int estado;
+        
+        [MessageBodyMemberAttribute(Namespace="http://www.firmas.example/", Order=1)]
+        public string mensaje;
+        
+        public CertificateVinculacionEmpresaResponse() {
+        }
+        
+        public CertificateVinculacionEmpresaResponse(int estado, string mensaje) {
+            this.estado = estado;
+            this.mensaje = mensaje;
+        }
+    }
+    
+    [DebuggerStepThroughAttribute()]
     [GeneratedCodeAttribute("System.ServiceModel", "4.0.0.0")]
     public class CertificateVinculacionEmpresaPortTypeClient : System.ServiceModel.ClientBase<ZenreFen.ServiceReference1.CertificateVinculacionEmpresaPortType>, ZenreFen.ServiceReference1.CertificateVinculacionEmpresaPortType {
         public CertificateVinculacionEmpresaPortTypeClient() {
@@ -452,6 +633,23 @@ namespace ZenreFen.ServiceReference1 {
     [DebuggerStepThroughAttribute()]
     [EditorBrowsableAttribute(EditorBrowsableState.Advanced)]
     [GeneratedCodeAttribute("System.ServiceModel", "4.0.0.0")]
+    [MessageContractAttribute(WrapperName="TiempoUsoOTPRequest", WrapperNamespace="http://www.firmas.example/", IsWrapped=true)]
+    public class TiempoUsoOTPRequest {
+        
+        [MessageBodyMemberAttribute(Namespace="http://www.firmas.example/", Order=0)]
+        public int tiempootp;
+        
+        public TiempoUsoOTPRequest() {
+        }
+        
+        public TiempoUsoOTPRequest(int tiempootp) {
+            this.tiempootp = tiempootp;
+        }
+    }
+    
+    [DebuggerStepThroughAttribute()]
+    [EditorBrowsableAttribute(EditorBrowsableState.Advanced)]
+    [GeneratedCodeAttribute("System.ServiceModel", "4.0.0.0")]
     [MessageContractAttribute(WrapperName="TiempoUsoOTPResponse", WrapperNamespace="http://www.andesscd.com.co/", IsWrapped=true)]
     public class TiempoUsoOTPResponse {
         
@@ -505,6 +703,23 @@ namespace ZenreFen.ServiceReference1 {
             return retVal.estado;
         }
     }
+    [DebuggerStepThroughAttribute()]
+    [EditorBrowsableAttribute(EditorBrowsableState.Advanced)]
+    [GeneratedCodeAttribute("System.ServiceModel", "4.0.0.0")]
+    [MessageContractAttribute(WrapperName="InvalidarOTPRequest", WrapperNamespace="http://www.firmas.example/", IsWrapped=true)]
+    public class InvalidarOTPRequest {
+        
+        [MessageBodyMemberAttribute(Namespace="http://www.firmas.example/", Order=0)]
+        public string otp;
+        
+        public InvalidarOTPRequest() {
+        }
+        
+        public InvalidarOTPRequest(string otp) {
+            this.otp = otp;
+        }
+    }
+    
     [DebuggerStepThroughAttribute()]
     [EditorBrowsableAttribute(EditorBrowsableState.Advanced)]
     [GeneratedCodeAttribute("System.ServiceModel", "4.0.0.0")]
@@ -564,6 +779,23 @@ namespace ZenreFen.ServiceReference1 {
     [DebuggerStepThroughAttribute()]
     [EditorBrowsableAttribute(EditorBrowsableState.Advanced)]
     [GeneratedCodeAttribute("System.ServiceModel", "4.0.0.0")]
+    [MessageContractAttribute(WrapperName="LoginRequest", WrapperNamespace="http://www.firmas.example/", IsWrapped=true)]
+    public class LoginRequest {
+        
+        [MessageBodyMemberAttribute(Namespace="http://www.firmas.example/", Order=0)]
+        public string cadena;
+        
+        public LoginRequest() {
+        }
+        
+        public LoginRequest(string cadena) {
+            this.cadena = cadena;
+        }
+    }
+    
+    [DebuggerStepThroughAttribute()]
+    [EditorBrowsableAttribute(EditorBrowsableState.Advanced)]
+    [GeneratedCodeAttribute("System.ServiceModel", "4.0.0.0")]
     [MessageContractAttribute(WrapperName="LoginResponse", WrapperNamespace="http://www.andesscd.com.co/", IsWrapped=true)]
     public class LoginResponse {
         
@@ -613,6 +845,235 @@ namespace ZenreFen.ServiceReference1 {
             ZenreFen.ServiceReference1.LoginRequest inValue = new ZenreFen.ServiceReference1.LoginRequest();
             inValue.cadena = cadena;
             ZenreFen.ServiceReference1.LoginResponse retVal = ((ZenreFen.ServiceReference1.LoginPortType)(this)).Login(inValue);
+            mensaje = retVal.mensaje;
+            return retVal.estado;
+        }
+    }
+    [System.Diagnostics.DebuggerStepThroughAttribute()]
+    [System.CodeDom.Compiler.GeneratedCodeAttribute("System.ServiceModel", "4.0.0.0")]
+    [System.ComponentModel.EditorBrowsableAttribute(System.ComponentModel.EditorBrowsableState.Advanced)]
+    [System.ServiceModel.MessageContractAttribute(WrapperName="DepartamentoRequest", WrapperNamespace="http://www.firmas-servicio.example/", IsWrapped=true)]
+    public class DepartamentoRequest {
+        
+        [System.ServiceModel.MessageBodyMemberAttribute(Namespace="http://www.firmas-servicio.example/", Order=0)]
+        public string cadena;
+        
+        public DepartamentoRequest() {
+        }
+        
+        public DepartamentoRequest(string cadena) {
+            this.cadena = cadena;
+        }
+    }
+    
+    [System.Diagnostics.DebuggerStepThroughAttribute()]
+    [System.CodeDom.Compiler.GeneratedCodeAttribute("System.ServiceModel", "4.0.0.0")]
+    [System.ComponentModel.EditorBrowsableAttribute(System.ComponentModel.EditorBrowsableState.Advanced)]
+    [System.ServiceModel.MessageContractAttribute(WrapperName="DepartamentoResponse", WrapperNamespace="http://www.firmas-servicio.example/", IsWrapped=true)]
+    public class DepartamentoResponse {
+        
+        [System.ServiceModel.MessageBodyMemberAttribute(Namespace="http://www.firmas-servicio.example/", Order=0)]
+        public int estado;
+        
+        [System.ServiceModel.MessageBodyMemberAttribute(Namespace="http://www.firmas-servicio.example/", Order=1)]
+        public string mensaje;
+        
+        public DepartamentoResponse() {
+        }
+        
+        public DepartamentoResponse(int estado, string mensaje) {
+            this.estado = estado;
+            this.mensaje = mensaje;
+        }
+    }
+    
+    [System.Diagnostics.DebuggerStepThroughAttribute()]
+    [System.CodeDom.Compiler.GeneratedCodeAttribute("System.ServiceModel", "4.0.0.0")]
+    public class DepartamentoPortTypeClient : System.ServiceModel.ClientBase<ZenreFen.ServiceReference1.DepartamentoPortType>, ZenreFen.ServiceReference1.DepartamentoPortType {
+        
+        public DepartamentoPortTypeClient() {
+        }
+        
+        public DepartamentoPortTypeClient(string endpointConfigurationName) : 
+                base(endpointConfigurationName) {
+        }
+        
+        public DepartamentoPortTypeClient(string endpointConfigurationName, string remoteAddress) : 
+                base(endpointConfigurationName, remoteAddress) {
+        }
+        
+        public DepartamentoPortTypeClient(string endpointConfigurationName, System.ServiceModel.EndpointAddress remoteAddress) : 
+                base(endpointConfigurationName, remoteAddress) {
+        }
+        
+        public DepartamentoPortTypeClient(System.ServiceModel.Channels.Binding binding, System.ServiceModel.EndpointAddress remoteAddress) : 
+                base(binding, remoteAddress) {
+        }
+        
+        [System.ComponentModel.EditorBrowsableAttribute(System.ComponentModel.EditorBrowsableState.Advanced)]
+        ZenreFen.ServiceReference1.DepartamentoResponse ZenreFen.ServiceReference1.DepartamentoPortType.Departamento(ZenreFen.ServiceReference1.DepartamentoRequest request) {
+            return base.Channel.Departamento(request);
+        }
+        
+        public int Departamento(string cadena, out string mensaje) {
+            ZenreFen.ServiceReference1.DepartamentoRequest inValue = new ZenreFen.ServiceReference1.DepartamentoRequest();
+            inValue.cadena = cadena;
+            ZenreFen.ServiceReference1.DepartamentoResponse retVal = ((ZenreFen.ServiceReference1.DepartamentoPortType)(this)).Departamento(inValue);
+            mensaje = retVal.mensaje;
+            return retVal.estado;
+        }
+    }
+    
+    [System.Diagnostics.DebuggerStepThroughAttribute()]
+    [System.CodeDom.Compiler.GeneratedCodeAttribute("System.ServiceModel", "4.0.0.0")]
+    [System.ComponentModel.EditorBrowsableAttribute(System.ComponentModel.EditorBrowsableState.Advanced)]
+    [System.ServiceModel.MessageContractAttribute(WrapperName="MunicipioRequest", WrapperNamespace="http://www.firmas-servicio.example/", IsWrapped=true)]
+    public class MunicipioRequest {
+        
+        [System.ServiceModel.MessageBodyMemberAttribute(Namespace="http://www.firmas-servicio.example/", Order=0)]
+        public int id_departamento;
+        
+        public MunicipioRequest() {
+        }
+        
+        public MunicipioRequest(int id_departamento) {
+            this.id_departamento = id_departamento;
+        }
+    }
+    
+    [System.Diagnostics.DebuggerStepThroughAttribute()]
+    [System.CodeDom.Compiler.GeneratedCodeAttribute("System.ServiceModel", "4.0.0.0")]
+    [System.ComponentModel.EditorBrowsableAttribute(System.ComponentModel.EditorBrowsableState.Advanced)]
+    [System.ServiceModel.MessageContractAttribute(WrapperName="MunicipioResponse", WrapperNamespace="http://www.firmas-servicio.example/", IsWrapped=true)]
+    public class MunicipioResponse {
+        
+        [System.ServiceModel.MessageBodyMemberAttribute(Namespace="http://www.firmas-servicio.example/", Order=0)]
+        public int estado;
+        
+        [System.ServiceModel.MessageBodyMemberAttribute(Namespace="http://www.firmas-servicio.example/", Order=1)]
+        public string mensaje;
+        
+        public MunicipioResponse() {
+        }
+        
+        public MunicipioResponse(int estado, string mensaje) {
+            this.estado = estado;
+            this.mensaje = mensaje;
+        }
+    }
+    
+    [System.Diagnostics.DebuggerStepThroughAttribute()]
+    [System.CodeDom.Compiler.GeneratedCodeAttribute("System.ServiceModel", "4.0.0.0")]
+    public class MunicipioPortTypeClient : System.ServiceModel.ClientBase<ZenreFen.ServiceReference1.MunicipioPortType>, ZenreFen.ServiceReference1.MunicipioPortType {
+        
+        public MunicipioPortTypeClient() {
+        }
+        
+        public MunicipioPortTypeClient(string endpointConfigurationName) : 
+                base(endpointConfigurationName) {
+        }
+        
+        public MunicipioPortTypeClient(string endpointConfigurationName, string remoteAddress) : 
+                base(endpointConfigurationName, remoteAddress) {
+        }
+        
+        public MunicipioPortTypeClient(string endpointConfigurationName, System.ServiceModel.EndpointAddress remoteAddress) : 
+                base(endpointConfigurationName, remoteAddress) {
+        }
+        
+        public MunicipioPortTypeClient(System.ServiceModel.Channels.Binding binding, System.ServiceModel.EndpointAddress remoteAddress) : 
+                base(binding, remoteAddress) {
+        }
+        
+        [System.ComponentModel.EditorBrowsableAttribute(System.ComponentModel.EditorBrowsableState.Advanced)]
+        ZenreFen.ServiceReference1.MunicipioResponse ZenreFen.ServiceReference1.MunicipioPortType.Municipio(ZenreFen.ServiceReference1.MunicipioRequest request) {
+            return base.Channel.Municipio(request);
+        }
+        
+        public int Municipio(int id_departamento, out string mensaje) {
+            ZenreFen.ServiceReference1.MunicipioRequest inValue = new ZenreFen.ServiceReference1.MunicipioRequest();
+            inValue.id_departamento = id_departamento;
+            ZenreFen.ServiceReference1.MunicipioResponse retVal = ((ZenreFen.ServiceReference1.MunicipioPortType)(this)).Municipio(inValue);
+            mensaje = retVal.mensaje;
+            return retVal.estado;
+        }
+    }
+    
+    [System.Diagnostics.DebuggerStepThroughAttribute()]
+    [System.CodeDom.Compiler.GeneratedCodeAttribute("System.ServiceModel", "4.0.0.0")]
+    [System.ComponentModel.EditorBrowsableAttribute(System.ComponentModel.EditorBrowsableState.Advanced)]
+    [System.ServiceModel.MessageContractAttribute(WrapperName="ConsultarCertRequest", WrapperNamespace="http://www.firmas-servicio.example/", IsWrapped=true)]
+    public class ConsultarCertRequest {
+        
+        [System.ServiceModel.MessageBodyMemberAttribute(Namespace="http://www.firmas-servicio.example/", Order=0)]
+        public int tipoDoc;
+        
+        [System.ServiceModel.MessageBodyMemberAttribute(Namespace="http://www.firmas-servicio.example/", Order=1)]
+        public string documento;
+        
+        public ConsultarCertRequest() {
+        }
+        
+        public ConsultarCertRequest(int tipoDoc, string documento) {
+            this.tipoDoc = tipoDoc;
+            this.documento = documento;
+        }
+    }
+    
+    [System.Diagnostics.DebuggerStepThroughAttribute()]
+    [System.CodeDom.Compiler.GeneratedCodeAttribute("System.ServiceModel", "4.0.0.0")]
+    [System.ComponentModel.EditorBrowsableAttribute(System.ComponentModel.EditorBrowsableState.Advanced)]
+    [System.ServiceModel.MessageContractAttribute(WrapperName="ConsultarCertResponse", WrapperNamespace="http://www.firmas-servicio.example/", IsWrapped=true)]
+    public class ConsultarCertResponse {
+        
+        [System.ServiceModel.MessageBodyMemberAttribute(Namespace="http://www.firmas-servicio.example/", Order=0)]
+        public int estado;
+        
+        [System.ServiceModel.MessageBodyMemberAttribute(Namespace="http://www.firmas-servicio.example/", Order=1)]
+        public string mensaje;
+        
+        public ConsultarCertResponse() {
+        }
+        
+        public ConsultarCertResponse(int estado, string mensaje) {
+            this.estado = estado;
+            this.mensaje = mensaje;
+        }
+    }
+    
+    [System.Diagnostics.DebuggerStepThroughAttribute()]
+    [System.CodeDom.Compiler.GeneratedCodeAttribute("System.ServiceModel", "4.0.0.0")]
+    public class ConsultarCertPortTypeClient : System.ServiceModel.ClientBase<ZenreFen.ServiceReference1.ConsultarCertPortType>, ZenreFen.ServiceReference1.ConsultarCertPortType {
+        
+        public ConsultarCertPortTypeClient() {
+        }
+        
+        public ConsultarCertPortTypeClient(string endpointConfigurationName) : 
+                base(endpointConfigurationName) {
+        }
+        
+        public ConsultarCertPortTypeClient(string endpointConfigurationName, string remoteAddress) : 
+                base(endpointConfigurationName, remoteAddress) {
+        }
+        
+        public ConsultarCertPortTypeClient(string endpointConfigurationName, System.ServiceModel.EndpointAddress remoteAddress) : 
+                base(endpointConfigurationName, remoteAddress) {
+        }
+        
+        public ConsultarCertPortTypeClient(System.ServiceModel.Channels.Binding binding, System.ServiceModel.EndpointAddress remoteAddress) : 
+                base(binding, remoteAddress) {
+        }
+        
+        [System.ComponentModel.EditorBrowsableAttribute(System.ComponentModel.EditorBrowsableState.Advanced)]
+        ZenreFen.ServiceReference1.ConsultarCertResponse ZenreFen.ServiceReference1.ConsultarCertPortType.ConsultarCert(ZenreFen.ServiceReference1.ConsultarCertRequest request) {
+            return base.Channel.ConsultarCert(request);
+        }
+        
+        public int ConsultarCert(int tipoDoc, string documento, out string mensaje) {
+            ZenreFen.ServiceReference1.ConsultarCertRequest inValue = new ZenreFen.ServiceReference1.ConsultarCertRequest();
+            inValue.tipoDoc = tipoDoc;
+            inValue.documento = documento;
+            ZenreFen.ServiceReference1.ConsultarCertResponse retVal = ((ZenreFen.ServiceReference1.ConsultarCertPortType)(this)).ConsultarCert(inValue);
             mensaje = retVal.mensaje;
             return retVal.estado;
         }

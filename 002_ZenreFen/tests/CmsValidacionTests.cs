@@ -1,0 +1,44 @@
+using System;
+using System.Security.Cryptography.X509Certificates;
+using Org.BouncyCastle.Asn1.X509;
+using Org.BouncyCastle.Crypto.Generators;
+using Org.BouncyCastle.Crypto.Operators;
+using Org.BouncyCastle.Crypto;
+using Org.BouncyCastle.Math;
+using Org.BouncyCastle.Security;
+using Org.BouncyCastle.X509;
+using TorbeZa;
+using Xunit;
+
+namespace ZenreFen.Tests
+{
+    public class CmsValidacionTests
+    {
+        [Fact]
+        public void AceptaLaCadenaDelFirmante()
+        {
+            Assert.Equal(RESULTADO_VERIFICACION.VALIDO, CMS.validarCertificado(Datos.Certificado("firmante")));
+        }
+
+        [Fact]
+        public void RechazaUnCertificadoAutofirmado()
+        {
+            var generadorClaves = new RsaKeyPairGenerator();
+            generadorClaves.Init(new KeyGenerationParameters(new SecureRandom(), 2048));
+            AsymmetricCipherKeyPair claves = generadorClaves.GenerateKeyPair();
+            var nombre = new X509Name("CN=Autofirmado Prueba");
+            var generador = new X509V3CertificateGenerator();
+            generador.SetSerialNumber(BigInteger.One);
+            generador.SetIssuerDN(nombre);
+            generador.SetSubjectDN(nombre);
+            generador.SetNotBefore(DateTime.UtcNow.AddDays(-1));
+            generador.SetNotAfter(DateTime.UtcNow.AddDays(1));
+            generador.SetPublicKey(claves.Public);
+            var certificado = generador.Generate(new Asn1SignatureFactory("SHA256WithRSA", claves.Private));
+
+            var resultado = CMS.validarCertificado(new X509Certificate2(certificado.GetEncoded()));
+
+            Assert.Contains(resultado, new[] { RESULTADO_VERIFICACION.RAIZ_NO_CONFIABLE, RESULTADO_VERIFICACION.CADENA_INCOMPLETA });
+        }
+    }
+}

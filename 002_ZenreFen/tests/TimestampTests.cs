@@ -1,0 +1,71 @@
+using System;
+using System.Diagnostics;
+using System.IO;
+using System.Net.Sockets;
+using System.Threading;
+using System.Security.Cryptography;
+using Org.BouncyCastle.Cms;
+using Org.BouncyCastle.Tsp;
+using TorbeZa;
+using Xunit;
+
+namespace ZenreFen.Tests
+{
+    // Estampado de tiempo contra la TSA de prueba (stubs/tsa, http://localhost:3180/tsa).
+    public class TimestampTests
+    {
+        const string Tsa = "http://localhost:3180/tsa";
+
+        [Fact]
+        public void MarcaDeTiempoDelArchivo()
+        {
+            string dir = Path.Combine(Path.GetTempPath(), Path.GetRandomFileName());
+            Directory.CreateDirectory(dir);
+            string archivo = Path.Combine(dir, "acta.pdf");
+            File.WriteAllText(archivo, "acta de prueba");
+
+            new CMS(archivo).getTimestampToken(Tsa, "", "", archivo + ".tst");
+
+            var token = new TimeStampToken(new CmsSignedData(File.ReadAllBytes(archivo + ".tst")));
+            Assert.Equal(SHA1.Create().ComputeHash(File.ReadAllBytes(archivo)), token.TimeStampInfo.GetMessageImprintDigest());
+            Assert.InRange(token.TimeStampInfo.GenTime, DateTime.UtcNow.AddMinutes(-1), DateTime.UtcNow.AddMinutes(1));
+        }
+
+        [Fact]
+        public void FechaActualDeLaTsa()
+        {
+            Assert.InRange(CMS.getFechaActual(Tsa, "", ""), DateTime.UtcNow.AddMinutes(-1), DateTime.UtcNow.AddMinutes(1));
+        }
+
+        [Fact]
+        public void TsaConUsuarioYContrasena()
+        {
+            // Otra instancia de la TSA de prueba que exige autenticación Basic (responde 401 sin credenciales)
+            var inicio = new ProcessStartInfo("/usr/bin/python3", Path.Combine(Datos.Raiz, "stubs", "tsa", "tsa.py")) { UseShellExecute = false, RedirectStandardError = true };
+            inicio.EnvironmentVariables["TSA_USER"] = "tsa";
+            inicio.EnvironmentVariables["TSA_PORT"] = "3183";
+            using (Process tsa = Process.Start(inicio))
+            {
+                try
+                {
+                    for (int i = 0; i < 50; i++)
+                    {
+                        try { new TcpClient("127.0.0.1", 3183).Close(); break; }
+                        catch (SocketException) { Thread.Sleep(100); }
+                    }
+                    Assert.NotEmpty(CMS.getTimestampToken(new byte[20], "http://localhost:3183/tsa", "tsa", "tsa"));
+                }
+                finally
+                {
+                    tsa.Kill();
+                }
+            }
+        }
+
+        [Fact]
+        public void TsaQueNoRespondeLanzaExcepcion()
+        {
+            Assert.ThrowsAny<Exception>(() => CMS.getTimestampToken(new byte[20], "http://localhost:3189/tsa", "", ""));
+        }
+    }
+}
