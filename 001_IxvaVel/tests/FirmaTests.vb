@@ -73,11 +73,13 @@ Public Class FirmaTests
     Sub FirmaPdfCustodiadaYSigueTrasUnArchivoQueDesaparecio()
         Dim dir = CarpetaTemporal()
         For Each nombre In {"a.pdf", "b.pdf"}
-            Dim documento As New iTextSharp.text.Document()
-            iTextSharp.text.pdf.PdfWriter.GetInstance(documento, File.Create(Path.Combine(dir, nombre)))
-            documento.Open()
-            documento.Add(New iTextSharp.text.Paragraph("acta"))
-            documento.Close()
+            Using salida = File.Create(Path.Combine(dir, nombre))
+                Dim documento As New iTextSharp.text.Document()
+                iTextSharp.text.pdf.PdfWriter.GetInstance(documento, salida)
+                documento.Open()
+                documento.Add(New iTextSharp.text.Paragraph("acta"))
+                documento.Close()
+            End Using
         Next
         Dim mensaje As String = Nothing
         Dim fila As ListViewItem = Nothing

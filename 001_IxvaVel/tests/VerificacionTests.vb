@@ -42,7 +42,7 @@ Public Class VerificacionTests
                      Using f = Abrir()
                          SeleccionarCarpeta(f, dir)
                          AlAbrirse(f, Sub(d)
-                                          Esperar(Function() Control(Of Label)(d, "textoResultado").Text <> "Verificando...")
+                                          Esperar(Function() Control(Of Label)(d, "textoDocumento").Text <> "")
                                           resultado = d.Text & ": " & Control(Of Label)(d, "textoResultado").Text
                                           Dim fila = Control(Of ListView)(d, "listaFirmantes").Items(0)
                                           firmante = fila.SubItems.Cast(Of ListViewItem.ListViewSubItem).Select(Function(c) c.Text).ToArray()
