@@ -105,4 +105,27 @@ Public Class FirmaTests
         Dim firmas = New iTextSharp.text.pdf.PdfReader(Path.Combine(dir, "b.pdf")).AcroFields
         Assert.True(firmas.VerifySignature(firmas.GetSignatureNames()(0)).Verify())
     End Sub
+
+    <Fact>
+    Sub FirmaPkcs7LocalMuestraElRechazoDeCrypt32()
+        Dim dir = CarpetaTemporal()
+        File.WriteAllText(Path.Combine(dir, "a.txt"), "a")
+        Ejecutar("certmgr", "-add -c -p 1234 My " & Pki("firmante.p12"))
+        Dim fila As ListViewItem = Nothing
+        EnHiloUi(Sub()
+                     Using f = Abrir()
+                         SeleccionarCarpeta(f, dir)
+                         AlAbrirse(f, Sub(d)
+                                          Control(Of ListView)(d, "listaCertificados").Items.Cast(Of ListViewItem).First(Function(i) i.Text.Contains("CN=Firmante Prueba")).Selected = True
+                                          Control(Of Button)(d, "botonAceptar").PerformClick()
+                                      End Sub)
+                         Boton(f, "BotonFirmar").PerformClick()
+                         Esperar(Function() Boton(f, "textoEstado").Text = "Archivos Firmados")
+                         fila = Control(Of ListView)(f, "lv2").Items(0)
+                     End Using
+                 End Sub)
+        Assert.StartsWith("CryptAcquireContext error", fila.SubItems(1).Text)
+        Assert.Equal("Pink", fila.BackColor.Name)
+        Assert.True(File.Exists(Path.Combine(dir, "a.txt")))
+    End Sub
 End Class

@@ -82,4 +82,31 @@ Public Class FormularioPrincipalTests
             Ajustes().Save()
         End Try
     End Sub
+
+    <Fact>
+    Sub SalirCierraLaVentana()
+        EnHiloUi(Sub()
+                     Dim f = Abrir()
+                     Boton(f, "ToolStripButton1").PerformClick()
+                     Assert.True(f.IsDisposed)
+                 End Sub)
+    End Sub
+
+    <Fact>
+    Sub AlIniciarMuestraLaTsaConfigurada()
+        Dim s = Ajustes()
+        Dim antes = {s("usarTsa"), s("tsaUrl")}
+        s("usarTsa") = True
+        s("tsaUrl") = "http://localhost:3180/tsa"
+        Try
+            EnHiloUi(Sub()
+                         Using f = Abrir()
+                             Assert.Equal("Fecha y hora certificada desde http://localhost:3180/tsa", Boton(f, "textoConfiguracion").Text)
+                         End Using
+                     End Sub)
+        Finally
+            s("usarTsa") = antes(0)
+            s("tsaUrl") = antes(1)
+        End Try
+    End Sub
 End Class

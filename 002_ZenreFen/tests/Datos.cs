@@ -2,6 +2,9 @@ using System;
 using System.IO;
 using System.Security.Cryptography.X509Certificates;
 
+// Tests share the stand-in services and CMS's static proxy, so they run one at a time.
+[assembly: Xunit.CollectionBehavior(DisableTestParallelization = true)]
+
 namespace ZenreFen.Tests
 {
     // Rutas del repositorio y certificados de la PKI de prueba (stubs/pki).

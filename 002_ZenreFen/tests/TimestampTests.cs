@@ -63,9 +63,35 @@ namespace ZenreFen.Tests
         }
 
         [Fact]
-        public void TsaQueNoRespondeLanzaExcepcion()
+        public void ConProxyLaTsaSeConsultaAtravesDeEl()
         {
-            Assert.ThrowsAny<Exception>(() => CMS.getTimestampToken(new byte[20], "http://localhost:3189/tsa", "", ""));
+            var proxy = new TcpListener(System.Net.IPAddress.Loopback, 0);
+            proxy.Start();
+            var peticion = System.Threading.Tasks.Task.Run(() =>
+            {
+                using (TcpClient cliente = proxy.AcceptTcpClient())
+                {
+                    var lector = new StreamReader(cliente.GetStream());
+                    string linea = lector.ReadLine();
+                    var escritor = new StreamWriter(cliente.GetStream());
+                    escritor.Write("HTTP/1.1 502 Bad Gateway\r\nContent-Length: 0\r\nConnection: close\r\n\r\n");
+                    escritor.Flush();
+                    return linea;
+                }
+            });
+            // Requests to localhost never go through a proxy: the stand-in's other name is used.
+            const string tsaRemota = "http://ra.firmadigital.example:3180/tsa";
+            CMS.setProxy("127.0.0.1", ((System.Net.IPEndPoint)proxy.LocalEndpoint).Port);
+            try
+            {
+                Assert.ThrowsAny<Exception>(() => CMS.getFechaActual(tsaRemota, "", ""));
+                Assert.StartsWith("POST " + tsaRemota, peticion.Result);
+            }
+            finally
+            {
+                CMS.setProxy((System.Net.WebProxy)null);
+                proxy.Stop();
+            }
         }
     }
 }
