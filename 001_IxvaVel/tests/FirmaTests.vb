@@ -39,6 +39,14 @@ Module Firmas
         Loop
     End Sub
 
+    ''' <summary>When DialogoCertificados opens, chooses the test signer's local certificate and accepts.</summary>
+    Sub ElegirFirmante(f As Form)
+        AlAbrirse(f, Sub(d)
+                         Control(Of ListView)(d, "listaCertificados").Items.Cast(Of ListViewItem).First(Function(i) i.Text.Contains("CN=Firmante Prueba")).Selected = True
+                         Control(Of Button)(d, "botonAceptar").PerformClick()
+                     End Sub)
+    End Sub
+
     Function Estados(f As Form) As String()
         Return Control(Of ListView)(f, "lv2").Items.Cast(Of ListViewItem).Select(Function(i) i.SubItems(1).Text).ToArray()
     End Function
@@ -54,10 +62,7 @@ Public Class FirmaTests
         EnHiloUi(Sub()
                      Using f = Abrir()
                          SeleccionarCarpeta(f, dir)
-                         AlAbrirse(f, Sub(d)
-                                          Control(Of ListView)(d, "listaCertificados").Items.Cast(Of ListViewItem).First(Function(i) i.Text.Contains("CN=Firmante Prueba")).Selected = True
-                                          Control(Of Button)(d, "botonAceptar").PerformClick()
-                                      End Sub)
+                         ElegirFirmante(f)
                          Boton(f, "BotonFirmar").PerformClick()
                          Esperar(Function() Boton(f, "textoEstado").Text = "Archivos Firmados")
                          Assert.Equal({"Cofirma PKCS7 en acta.pdf.p7s"}, Estados(f))
@@ -115,10 +120,7 @@ Public Class FirmaTests
         EnHiloUi(Sub()
                      Using f = Abrir()
                          SeleccionarCarpeta(f, dir)
-                         AlAbrirse(f, Sub(d)
-                                          Control(Of ListView)(d, "listaCertificados").Items.Cast(Of ListViewItem).First(Function(i) i.Text.Contains("CN=Firmante Prueba")).Selected = True
-                                          Control(Of Button)(d, "botonAceptar").PerformClick()
-                                      End Sub)
+                         ElegirFirmante(f)
                          Boton(f, "BotonFirmar").PerformClick()
                          Esperar(Function() Boton(f, "textoEstado").Text = "Archivos Firmados")
                          fila = Control(Of ListView)(f, "lv2").Items(0)

@@ -94,19 +94,10 @@ Public Class FormularioPrincipalTests
 
     <Fact>
     Sub AlIniciarMuestraLaTsaConfigurada()
-        Dim s = Ajustes()
-        Dim antes = {s("usarTsa"), s("tsaUrl")}
-        s("usarTsa") = True
-        s("tsaUrl") = "http://localhost:3180/tsa"
-        Try
-            EnHiloUi(Sub()
-                         Using f = Abrir()
-                             Assert.Equal("Fecha y hora certificada desde http://localhost:3180/tsa", Boton(f, "textoConfiguracion").Text)
-                         End Using
-                     End Sub)
-        Finally
-            s("usarTsa") = antes(0)
-            s("tsaUrl") = antes(1)
-        End Try
+        ConTsa(True, "http://localhost:3180/tsa", Sub() EnHiloUi(Sub()
+                                                                     Using f = Abrir()
+                                                                         Assert.Equal("Fecha y hora certificada desde http://localhost:3180/tsa", Boton(f, "textoConfiguracion").Text)
+                                                                     End Using
+                                                                 End Sub))
     End Sub
 End Class

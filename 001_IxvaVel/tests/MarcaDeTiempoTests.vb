@@ -5,25 +5,16 @@ Public Class MarcaDeTiempoTests
     Private Function MarcarTiempo(dir As String, usarTsa As Boolean, url As String) As String
         File.WriteAllText(Path.Combine(dir, "acta.txt"), "acta")
         Dim estado As String = Nothing
-        Dim s = Ajustes()
-        Dim antes = {s("usarTsa"), s("tsaUrl")}
-        s("usarTsa") = usarTsa
-        s("tsaUrl") = url
-        Try
-            EnHiloUi(Sub()
-                         Using f = Abrir()
-                             SeleccionarCarpeta(f, dir)
-                             Dim lv = Control(Of ListView)(f, "lv2")
-                             lv.Items(0).Selected = True
-                             AlAbrirse(f, Sub(d) Return)
-                             Boton(f, "BotonTimeStamp").PerformClick()
-                             estado = lv.Items(0).SubItems(1).Text
-                         End Using
-                     End Sub)
-        Finally
-            s("usarTsa") = antes(0)
-            s("tsaUrl") = antes(1)
-        End Try
+        ConTsa(usarTsa, url, Sub() EnHiloUi(Sub()
+                                                 Using f = Abrir()
+                                                     SeleccionarCarpeta(f, dir)
+                                                     Dim lv = Control(Of ListView)(f, "lv2")
+                                                     lv.Items(0).Selected = True
+                                                     AlAbrirse(f, Sub(d) Return)
+                                                     Boton(f, "BotonTimeStamp").PerformClick()
+                                                     estado = lv.Items(0).SubItems(1).Text
+                                                 End Using
+                                             End Sub))
         Return estado
     End Function
 

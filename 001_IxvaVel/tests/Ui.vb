@@ -78,4 +78,18 @@ Module Ui
         If nuevos Then Return DirectCast(Activator.CreateInstance(tipo, True), ApplicationSettingsBase)
         Return DirectCast(tipo.GetProperty("Default").GetValue(Nothing), ApplicationSettingsBase)
     End Function
+
+    ''' <summary>Runs cuerpo with the TSA settings set as given, then puts them back.</summary>
+    Sub ConTsa(usarTsa As Boolean, url As String, cuerpo As Action)
+        Dim s = Ajustes()
+        Dim antes = {s("usarTsa"), s("tsaUrl")}
+        s("usarTsa") = usarTsa
+        s("tsaUrl") = url
+        Try
+            cuerpo()
+        Finally
+            s("usarTsa") = antes(0)
+            s("tsaUrl") = antes(1)
+        End Try
+    End Sub
 End Module
