@@ -2,8 +2,8 @@ Imports System.IO
 Imports System.Security.Cryptography.X509Certificates
 
 ''' <summary>
-''' Processes one listed file and writes its outcome into the row's Estado column. Only
-''' verification has callers.
+''' Processes one listed file and writes its outcome into the row's Estado column, on the
+''' window's thread. Only verification has callers.
 ''' </summary>
 Public Class ClaseProcesadora
 
@@ -31,20 +31,19 @@ Public Class ClaseProcesadora
                 ' check a timestamp.
                 cms.decode(salida, False)
                 resultado = cms.verificar(My.Settings.tsaUrl, My.Settings.tsaUser, My.Settings.tsaPassword, dn, serial, False)
+                Dim texto As String = resultado.ToString() & " " & TorbeZa.CMS.ParseDN2String(dn, "CN")
                 If resultado = TorbeZa.RESULTADO_VERIFICACION.VALIDO Then
-                    item.BackColor = Color.LightBlue
+                    FormularioPrincipal.mostrarFila(item, texto, Color.LightBlue)
                 Else
-                    item.BackColor = Color.Pink
+                    FormularioPrincipal.mostrarFila(item, texto, Color.Pink)
                 End If
-                item.SubItems(1).Text = resultado.ToString() & " " & TorbeZa.CMS.ParseDN2String(dn, "CN")
             Catch exc As Exception
-                item.BackColor = Color.Pink
-                item.SubItems(1).Text = "Error " + exc.Message
+                FormularioPrincipal.mostrarFila(item, "Error " + exc.Message, Color.Pink)
             Finally
                 cms.cerrarStreamEntrada()
                 salida.Close()
                 File.Delete(CType(salida, FileStream).Name)
-                item.ListView.Refresh()
+                FormularioPrincipal.enUi(item.ListView, Sub() item.ListView.Refresh())
             End Try
         End If
     End Sub

@@ -101,7 +101,7 @@ Public Class DialogoConfiguracion
 
     ''' <summary>
     ''' The URL is saved and the proxy reapplied on every keystroke, so a failing setProxy shows the
-    ''' message for each edit.
+    ''' message for each edit. An emptied URL stops using the proxy.
     ''' </summary>
     Private Sub urlProxy_TextChanged(sender As Object, e As EventArgs) Handles urlProxy.TextChanged
         My.Settings.proxyUrl = urlProxy.Text
@@ -109,6 +109,8 @@ Public Class DialogoConfiguracion
         Try
             If Not String.IsNullOrEmpty(My.Settings.proxyUrl) And My.Settings.proxyPort > 0 Then
                 CMS.setProxy(My.Settings.proxyUrl, My.Settings.proxyPort)
+            ElseIf String.IsNullOrEmpty(My.Settings.proxyUrl) Then
+                CMS.setProxy(CType(Nothing, System.Net.WebProxy))
             End If
         Catch ex As Exception
             MsgBox("No puede establecer un proxy con los datos proporcionados")

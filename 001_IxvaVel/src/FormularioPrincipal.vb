@@ -27,9 +27,10 @@ Public Class FormularioPrincipal
 
         SystemImageListManager.SetListViewImageList(lv2, False, False)
         System.Threading.Thread.CurrentThread.Priority = Threading.ThreadPriority.Normal
-        ' The signing and verification workers update the list view, progress bar and labels
-        ' directly from background threads. With this check enabled those accesses would throw
-        ' InvalidOperationException when run under the debugger.
+        ' The signing and verification workers still read the selection and the certificate
+        ' dialog's fields from their threads. With this check enabled those reads would throw
+        ' InvalidOperationException when run under the debugger. Every change they make to the
+        ' list view, progress bar and labels goes through enUi.
         System.Windows.Forms.Control.CheckForIllegalCrossThreadCalls = False
         TorbeZa.CMS.setFull("<CLAVE_DESBLOQUEO>")
         If Not My.Computer.FileSystem.DirectoryExists(System.Environment.GetFolderPath(System.Environment.SpecialFolder.ApplicationData) & "\RenlalorSigner") Then
@@ -38,6 +39,25 @@ Public Class FormularioPrincipal
         ' The path ends with a backslash, so callers append a file name directly, as the
         ' verification temp files do.
         rutaDirectorioAplicacion = System.Environment.GetFolderPath(System.Environment.SpecialFolder.ApplicationData) & "\RenlalorSigner\"
+    End Sub
+
+    ''' <summary>
+    ''' Runs accion on the thread that owns control, without waiting for it when called from a worker.
+    ''' </summary>
+    Public Shared Sub enUi(control As Control, accion As MethodInvoker)
+        If control.InvokeRequired Then control.BeginInvoke(accion) Else accion()
+    End Sub
+
+    ''' <summary>
+    ''' Shows a row's state, and its color when one is given, from any thread.
+    ''' </summary>
+    Public Shared Sub mostrarFila(item As ListViewItem, texto As String, Optional color As Color = Nothing)
+        Dim lista As ListView = item.ListView
+        enUi(lista, Sub()
+                        If Not color.IsEmpty Then item.BackColor = color
+                        item.SubItems(1).Text = texto
+                        lista.Refresh()
+                    End Sub)
     End Sub
 
     Private Sub cmdExit_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
@@ -216,9 +236,11 @@ Public Class FormularioPrincipal
                 listaItemFirmar = lv2.SelectedItems
             End If
 
-            textoEstado.Text = "Firmando Archivos "
-            progreso.Maximum = listaItemFirmar.Count
-            progreso.Value = 0
+            enUi(Me, Sub()
+                         textoEstado.Text = "Firmando Archivos "
+                         progreso.Maximum = listaItemFirmar.Count
+                         progreso.Value = 0
+                     End Sub)
 
             ' The custodial web client is built once per batch and only when the custodial option
             ' is chosen. Otherwise it stays Nothing.
@@ -229,7 +251,7 @@ Public Class FormularioPrincipal
 
             For Each item In listaItemFirmar
 
-                progreso.Value += 1
+                enUi(Me, Sub() progreso.Value += 1)
                 ' The folder comes from the tree selection each time an item is processed.
                 ' Changing folders during a batch changes where the remaining names are looked up.
                 rutaArchivoFirmar = ExpTree1.SelectedItem.Path + "\" + item.Text
@@ -246,14 +268,14 @@ Public Class FormularioPrincipal
                 Else
                     If Me.dialogoCertificados.radioCustodiado.Checked Then
                         procesoFirma = "Solo se pueden firmar Pdf con certificados custodiados!"
+                        mostrarFila(item, procesoFirma, Color.Pink)
+                        Continue For
                     Else
                         procesoFirma = "Firmando en formato PKCS7, por favor espere..."
                     End If
                 End If
 
-                item.BackColor = Color.LightYellow
-                item.SubItems(1).Text = procesoFirma
-                item.ListView.Refresh()
+                mostrarFila(item, procesoFirma, Color.LightYellow)
 
                 ' The detached signature suffix comes from the p7z setting. It is also used for
                 ' naming co-signatures of non-signature files.
@@ -343,9 +365,7 @@ Public Class FormularioPrincipal
                     End If
 
                 Catch exc As Exception
-                    item.BackColor = Color.Pink
-                    item.SubItems(1).Text = exc.Message
-                    item.ListView.Refresh()
+                    mostrarFila(item, exc.Message, Color.Pink)
                     ' Each cleanup step has its own Try because, depending on where the failure
                     ' happened, the ".tmp" file or the ".original" file may not exist. A missing
                     ' file must not stop the other step from running.
@@ -370,9 +390,7 @@ Public Class FormularioPrincipal
 
                 End Try
 
-                item.BackColor = Color.LightBlue
-                item.SubItems(1).Text = procesoFirma
-                item.ListView.Refresh()
+                mostrarFila(item, procesoFirma, Color.LightBlue)
             Next
         Catch exc As OutOfMemoryException
             ' Available memory is converted from bytes to megabytes and rounded, for example
@@ -381,7 +399,7 @@ Public Class FormularioPrincipal
         Catch exc As Exception
             MsgBox(exc.Message)
         Finally
-            textoEstado.Text = "Archivos Firmados"
+            enUi(Me, Sub() textoEstado.Text = "Archivos Firmados")
         End Try
     End Sub
 
@@ -411,7 +429,7 @@ Public Class FormularioPrincipal
             End If
 
             ' Signing runs on a low-priority thread so the window keeps repainting. It relies on
-            ' the cross-thread setting in the constructor.
+            ' enUi for its changes to the window.
             Dim hilo As New System.Threading.Thread(AddressOf procesarFirmas)
             hilo.Priority = Threading.ThreadPriority.Lowest
             hilo.Start()
@@ -459,13 +477,15 @@ Public Class FormularioPrincipal
                 dgVerificar = New DialogoVerificacion(tituloVentana, ExpTree1.SelectedItem.Path + "\" + itemVerificar.Text)
                 dgVerificar.ShowDialog()
             Else
-                textoEstado.Text = "Verificando Archivos"
-                progreso.Maximum = listaItems.Count
-                progreso.Value = 0
+                enUi(Me, Sub()
+                             textoEstado.Text = "Verificando Archivos"
+                             progreso.Maximum = listaItems.Count
+                             progreso.Value = 0
+                         End Sub)
                 For Each itemVerificar In listaItems
-                    progreso.Value += 1
+                    enUi(Me, Sub() progreso.Value += 1)
                     rutaArchivoVerificar = ExpTree1.SelectedItem.Path + "\" + itemVerificar.Text
-                    itemVerificar.SubItems(1).Text = "Verificando..."
+                    mostrarFila(itemVerificar, "Verificando...")
                     Try
                         cms = New TorbeZa.CMS(ExpTree1.SelectedItem.Path + "\" + itemVerificar.SubItems(0).Text)
                         If cms.estaFirmado Then
@@ -487,18 +507,18 @@ Public Class FormularioPrincipal
                             ' Unsigned files are labelled by extension only, with no content
                             ' check.
                             If System.IO.Path.GetExtension(ExpTree1.SelectedItem.Path + "\" + itemVerificar.SubItems(0).Text).ToLower() = ".pdf" Then
-                                itemVerificar.SubItems(1).Text = "Documento Pdf"
+                                mostrarFila(itemVerificar, "Documento Pdf")
                             ElseIf System.IO.Path.GetExtension(ExpTree1.SelectedItem.Path + "\" + itemVerificar.SubItems(0).Text).ToLower() = ".xml" Then
-                                itemVerificar.SubItems(1).Text = "Documento Xml"
+                                mostrarFila(itemVerificar, "Documento Xml")
                             Else
-                                itemVerificar.SubItems(1).Text = "No es una firma"
+                                mostrarFila(itemVerificar, "No es una firma")
                             End If
 
                         End If
                     Catch exc As Exception
-                        itemVerificar.SubItems(1).Text = "Error " + exc.Message
+                        mostrarFila(itemVerificar, "Error " + exc.Message)
                     Finally
-                        lv2.Refresh()
+                        enUi(lv2, Sub() lv2.Refresh())
                     End Try
 
 
@@ -510,7 +530,7 @@ Public Class FormularioPrincipal
         Catch exc As Exception
             MsgBox(exc.Message)
         Finally
-            textoEstado.Text = "Archivos Verificados"
+            enUi(Me, Sub() textoEstado.Text = "Archivos Verificados")
         End Try
     End Sub
 

@@ -1,13 +1,5 @@
 Public Class CertificarWebTests
 
-    Private Shared Function PuertoLibre() As Integer
-        Dim l As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
-        l.Start()
-        Dim puerto = CType(l.LocalEndpoint, Net.IPEndPoint).Port
-        l.Stop()
-        Return puerto
-    End Function
-
     ''' <summary>Opens the dialog from the toolbar, fills URL and file, presses Certificar and picks the custodial
     ''' certificate in DialogoCertificados. Returns the message shown at the end.</summary>
     Private Shared Function Certificar(url As String, archivo As String) As String

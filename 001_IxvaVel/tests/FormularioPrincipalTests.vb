@@ -84,6 +84,31 @@ Public Class FormularioPrincipalTests
     End Sub
 
     <Fact>
+    Sub VaciarLaUrlDelProxyDejaDeUsarlo()
+        Dim s = Ajustes()
+        Dim antes = {s("proxyUrl"), s("proxyPort")}
+        s("proxyPort") = PuertoLibre()
+        Try
+            EnHiloUi(Sub()
+                         Using f = Abrir()
+                             AlAbrirse(f, Sub(d)
+                                              Control(Of TextBox)(d, "urlProxy").Text = "127.0.0.1"
+                                              Control(Of TextBox)(d, "urlProxy").Text = ""
+                                          End Sub)
+                             Boton(f, "ToolStripButton3").PerformClick()
+                         End Using
+                     End Sub)
+            ' The stand-in TSA under a name that is not local, which a proxy would carry.
+            TorbeZa.CMS.getFechaActual("http://ra.firmadigital.example:3180/tsa", "", "")
+        Finally
+            s("proxyUrl") = antes(0)
+            s("proxyPort") = antes(1)
+            s.Save()
+            TorbeZa.CMS.setProxy(CType(Nothing, Net.WebProxy))
+        End Try
+    End Sub
+
+    <Fact>
     Sub SalirCierraLaVentana()
         EnHiloUi(Sub()
                      Dim f = Abrir()

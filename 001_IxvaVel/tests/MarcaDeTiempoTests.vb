@@ -25,12 +25,7 @@ Public Class MarcaDeTiempoTests
 
     <Fact>
     Sub TsaQueNoRespondeDejaElError()
-        Dim dir = CarpetaTemporal()
-        Dim l As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
-        l.Start()
-        Dim url = "http://127.0.0.1:" & CType(l.LocalEndpoint, Net.IPEndPoint).Port & "/tsa"
-        l.Stop()
-        Assert.StartsWith("Error: ", MarcarTiempo(dir, True, url))
+        Assert.StartsWith("Error: ", MarcarTiempo(CarpetaTemporal(), True, "http://127.0.0.1:" & PuertoLibre() & "/tsa"))
     End Sub
 
     <Fact>

@@ -66,6 +66,15 @@ Module Ui
         Application.DoEvents()
     End Sub
 
+    ''' <summary>A loopback port where nothing listens.</summary>
+    Function PuertoLibre() As Integer
+        Dim l As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
+        l.Start()
+        Dim puerto = CType(l.LocalEndpoint, Net.IPEndPoint).Port
+        l.Stop()
+        Return puerto
+    End Function
+
     Function CarpetaTemporal() As String
         Dim ruta = Path.Combine(Path.GetTempPath(), "ixvavel-" & Guid.NewGuid().ToString("N"))
         Directory.CreateDirectory(ruta)

@@ -21,12 +21,15 @@ Public Class VerificacionTests
             EnHiloUi(Sub()
                          Using f = Abrir()
                              SeleccionarCarpeta(f, dir)
+                             ' The workers must change the list on the window's thread.
+                             System.Windows.Forms.Control.CheckForIllegalCrossThreadCalls = True
                              Boton(f, "BotonVerificar").PerformClick()
                              Esperar(Function() Estados(f).All(Function(e) e <> "." AndAlso e <> "Verificando..."))
                              resultado = Estados(f)
                          End Using
                      End Sub)
         Finally
+            System.Windows.Forms.Control.CheckForIllegalCrossThreadCalls = False
             s("verificacionRapida") = antes
         End Try
         Assert.Equal({"VALIDO Firmante Prueba", "VALIDO Firmante Prueba", "No es una firma", "DOCUMENTO_ORIGINAL_MODIFICADO Firmante Prueba"}, resultado)

@@ -1,7 +1,9 @@
 using System;
+using System.Collections.Generic;
 using System.IO;
 using System.Linq;
 using System.Text;
+using System.Xml.Linq;
 using TorbeZa;
 using Xunit;
 
@@ -36,7 +38,11 @@ namespace ZenreFen.Tests
             Auxiliar.setNTPServer("127.0.0.1");
             Auxiliar.setMailClient("localhost", 2525, "prueba", "prueba", "remite@prueba.example");
 
-            new Auxiliar().enviarCorreos(Datos.Certificado("firmante"), new StreamReader(new MemoryStream(Encoding.UTF8.GetBytes(csv))), ";", adjuntos, "Asunto", "Cuerpo");
+            var errores = new List<string>();
+            Auxiliar.ProgresoCorreoEvent alAvanzar = (s, arg) => { if (arg.estado == ProgresoArg.ERROR) errores.Add(arg.mail); };
+            Auxiliar.progresoCorreo += alAvanzar;
+            try { new Auxiliar().enviarCorreos(Datos.Certificado("firmante"), new StreamReader(new MemoryStream(Encoding.UTF8.GetBytes(csv))), ";", adjuntos, "Asunto", "Cuerpo"); }
+            finally { Auxiliar.progresoCorreo -= alAvanzar; }
 
             string[] correos = Directory.GetFiles(CarpetaCorreo).Select(File.ReadAllText).Where(c => c.Contains(id)).ToArray();
             Assert.Equal(2, correos.Length);
@@ -46,6 +52,28 @@ namespace ZenreFen.Tests
             string dos = correos.Single(c => c.Contains("To: " + id + "2@"));
             Assert.Contains("filename=dos.txt.p7s", dos);
             Assert.Contains(Convert.ToBase64String(Encoding.UTF8.GetBytes("adjunto dos")), dos);
+            Assert.Equal(new[] { id + "3@prueba.example" }, errores);
+            // El testimonio del envio queda en la carpeta de adjuntos
+            XDocument testimonio = XDocument.Load(Directory.GetFiles(adjuntos, "log_correo_*.xml").Single());
+            Assert.Equal(new[] { "si", "si", "no" }, testimonio.Descendants("Correo").Select(c => c.Element("enviado").Value));
+        }
+
+        [Fact]
+        public void FirmarEnMasaDejaElTestimonioAunConArchivosSinExtension()
+        {
+            string origen = carpetaTemporal(), destino = carpetaTemporal();
+            File.WriteAllText(Path.Combine(origen, "LEEME"), "sin extension");
+            Auxiliar.setNTPServer("127.0.0.1");
+            Auxiliar.setFromFolder(origen);
+            Auxiliar.setToFolder(destino);
+
+            // La firma PKCS#7 de cada archivo no se hace aqui: stubs/crypt32 no tiene contenedores de claves
+            Assert.False(new Auxiliar().firmarEnMasa(Datos.Certificado("firmante"), false, false, false));
+
+            XElement archivo = XDocument.Load(Directory.GetFiles(destino, "log_firma_*.xml").Single()).Descendants("Archivo").Single();
+            Assert.Equal("LEEME", archivo.Element("nombre").Value);
+            Assert.Equal("sin extencion", archivo.Element("extencion_detectada").Value);
+            Assert.True(File.Exists(Path.Combine(origen, "LEEME")));
         }
 
         [Fact]

@@ -1,6 +1,8 @@
 using System;
 using System.Diagnostics;
 using System.IO;
+using System.Linq;
+using System.Security.Cryptography.Pkcs;
 using System.Text;
 using TorbeZa;
 using Xunit;
@@ -19,11 +21,16 @@ namespace ZenreFen.Tests
         {
             string doc = Path.Combine(dir, "doc.txt"), p7s = doc + ".p7s";
             File.WriteAllText(doc, Texto);
-            var p = Process.Start(new ProcessStartInfo("openssl", $"cms -sign -nodetach -binary -outform DER -md sha1 -in \"{doc}\" -out \"{p7s}\"" +
-                $" -signer \"{Datos.Pki("firmante.crt")}\" -inkey \"{Datos.Pki("firmante.key")}\" -certfile \"{Datos.Pki("chain.pem")}\"") { UseShellExecute = false });
+            Openssl($"cms -sign -nodetach -binary -outform DER -md sha1 -in \"{doc}\" -out \"{p7s}\"" +
+                $" -signer \"{Datos.Pki("firmante.crt")}\" -inkey \"{Datos.Pki("firmante.key")}\" -certfile \"{Datos.Pki("chain.pem")}\"");
+            return p7s;
+        }
+
+        static void Openssl(string argumentos)
+        {
+            var p = Process.Start(new ProcessStartInfo("openssl", argumentos) { UseShellExecute = false });
             p.WaitForExit();
             Assert.Equal(0, p.ExitCode);
-            return p7s;
         }
 
         // Como ClaseProcesadora: la salida queda abierta porque verificar la vuelve a leer para el sello de tiempo.
@@ -70,6 +77,25 @@ namespace ZenreFen.Tests
             string p7s = FirmarConOpenssl(), cofirma = p7s + ".co.p7s";
             new CMS(p7s).coFirmar(Datos.ConClave("firmante"), cofirma, "http://localhost:3180/tsa", null, null);
             Assert.Equal(RESULTADO_VERIFICACION.VALIDO, Verificar(cofirma));
+            // Sin decode previo, verificar decodifica por su cuenta
+            Assert.Equal(RESULTADO_VERIFICACION.VALIDO, new CMS(cofirma).verificar(null, null, null, true));
+            var firmada = new SignedCms();
+            firmada.Decode(File.ReadAllBytes(cofirma));
+            Assert.Single(firmada.SignerInfos.Cast<SignerInfo>(), f => f.DigestAlgorithm.Value == "2.16.840.1.101.3.4.2.1");
+        }
+
+        [Fact]
+        public void VerificarRechazaElSelloDeUnaTsaAutofirmada()
+        {
+            string certificado = Path.Combine(dir, "tsa.crt"), llave = Path.Combine(dir, "tsa.key");
+            Openssl($"req -x509 -newkey rsa:2048 -nodes -days 1 -subj /CN=TSA-Autofirmada -addext extendedKeyUsage=critical,timeStamping -keyout \"{llave}\" -out \"{certificado}\"");
+            string p7s = FirmarConOpenssl(), cofirma = p7s + ".co.p7s";
+            using (Process tsa = Datos.IniciarTsa(3184, "TSA_CERT", certificado, "TSA_KEY", llave))
+            {
+                try { new CMS(p7s).coFirmar(Datos.ConClave("firmante"), cofirma, "http://localhost:3184/tsa", null, null); }
+                finally { tsa.Kill(); }
+            }
+            Assert.Equal(RESULTADO_VERIFICACION.TIMESTAMP_NO_CONFIABLE, new CMS(cofirma).verificar(null, null, null, false));
         }
     }
 }

@@ -41,18 +41,10 @@ namespace ZenreFen.Tests
         public void TsaConUsuarioYContrasena()
         {
             // Otra instancia de la TSA de prueba que exige autenticación Basic (responde 401 sin credenciales)
-            var inicio = new ProcessStartInfo("/usr/bin/python3", Path.Combine(Datos.Raiz, "stubs", "tsa", "tsa.py")) { UseShellExecute = false, RedirectStandardError = true };
-            inicio.EnvironmentVariables["TSA_USER"] = "tsa";
-            inicio.EnvironmentVariables["TSA_PORT"] = "3183";
-            using (Process tsa = Process.Start(inicio))
+            using (Process tsa = Datos.IniciarTsa(3183, "TSA_USER", "tsa"))
             {
                 try
                 {
-                    for (int i = 0; i < 50; i++)
-                    {
-                        try { new TcpClient("127.0.0.1", 3183).Close(); break; }
-                        catch (SocketException) { Thread.Sleep(100); }
-                    }
                     Assert.NotEmpty(CMS.getTimestampToken(new byte[20], "http://localhost:3183/tsa", "tsa", "tsa"));
                 }
                 finally

@@ -1,7 +1,7 @@
 #!/usr/bin/python3
 # Stand-in for the TSA: answers RFC 3161 requests (HTTP POST application/timestamp-query on /tsa) by handing
 # each one to `openssl ts -reply` with stubs/pki's TSA certificate. Basic auth only when TSA_USER is set;
-# TSA_PORT (default 3180) lets a test run a second instance.
+# TSA_PORT (default 3180) lets a test run a second instance, TSA_CERT and TSA_KEY with another signer.
 import base64, os, subprocess, sys, tempfile, threading
 from http.server import BaseHTTPRequestHandler, ThreadingHTTPServer
 
@@ -9,6 +9,8 @@ AQUI = os.path.dirname(os.path.abspath(__file__))
 PKI = os.path.join(AQUI, "..", "pki")
 USUARIO = os.environ.get("TSA_USER", "")
 CLAVE = os.environ.get("TSA_PASSWORD", "tsa")
+CERTIFICADO = os.environ.get("TSA_CERT", os.path.join(PKI, "tsa.crt"))
+LLAVE = os.environ.get("TSA_KEY", os.path.join(PKI, "tsa.key"))
 candado = threading.Lock()  # the serial file is shared by every reply
 
 
@@ -38,8 +40,8 @@ class Tsa(BaseHTTPRequestHandler):
             with open(q, "wb") as f:
                 f.write(consulta)
             p = subprocess.run(["openssl", "ts", "-reply", "-config", os.path.join(AQUI, "tsa.cnf"),
-                                "-queryfile", q, "-signer", os.path.join(PKI, "tsa.crt"),
-                                "-inkey", os.path.join(PKI, "tsa.key"), "-chain", os.path.join(PKI, "chain.pem"),
+                                "-queryfile", q, "-signer", CERTIFICADO,
+                                "-inkey", LLAVE, "-chain", os.path.join(PKI, "chain.pem"),
                                 "-out", r], capture_output=True)
             if p.returncode != 0:
                 sys.stderr.write(p.stderr.decode(errors="replace"))

@@ -190,7 +190,7 @@ namespace TorbeZa
                     }
                     else
                     {
-                        archivo.Add(new XElement("extencion detectada", "sin extencion"));
+                        archivo.Add(new XElement("extencion_detectada", "sin extencion"));
                         nombreArchivoDestino = nombreArchivo + ".p7z";
                         firma.firmar(certificado, toFolder + "\\" + nombreArchivoDestino, "http://tsa.firmas-servicio.example/", null, null);
                         archivo.Add(new XElement("firmado", "si"));
@@ -243,7 +243,6 @@ namespace TorbeZa
 
             XDocument documentoXML = new XDocument(documentoDeclaracion, comentario, proceso);
             documentoXML.Save(toFolder + "\\log_firma_" + momento.Year.ToString() + "_" + momento.Month.ToString() + "_" + momento.Day.ToString() + "_" + momento.Hour.ToString() + "_" + momento.Minute.ToString() + "_" + momento.Second.ToString() + ".xml");
-            File.Delete(toFolder + "\\log_firma_" + momento.Year.ToString() + "_" + momento.Month.ToString() + "_" + momento.Day.ToString() + "_" + momento.Hour.ToString() + "_" + momento.Minute.ToString() + "_" + momento.Second.ToString() + ".xml");
             return estado;
         }
 
@@ -296,15 +295,19 @@ namespace TorbeZa
             }
 
             archivoCSV.BaseStream.Seek(0, SeekOrigin.Begin);
+            archivoCSV.DiscardBufferedData();
             while (true)
             {
                 XElement correo = new XElement("Correo");
                 ProgresoArg prog;
+                correoDestino = null;
+                archivoAdjuntoPath = null;
                 try
                 {
                     registro = archivoCSV.ReadLine();
                     if (registro == null)
                         break;
+                    if (registros == 0) registro = registro.TrimStart('\uFEFF');
                     registroPartes = registro.Split(new char[] { separador[0] });
                     if (registroPartes.Length < 2)
                         throw new Exception("Error en el registro " + (registros + 1) + ", deber tener al menos dos columnas");
@@ -366,6 +369,17 @@ namespace TorbeZa
                 {
                     correo.Add(new XElement("enviado", "no"));
                     correo.Add(new XElement("error", e.Message));
+                    prog = new ProgresoArg();
+                    prog.totalArchivos = totalCorreos;
+                    prog.mail = correoDestino;
+                    prog.archivo = archivoAdjuntoPath;
+                    prog.estado = ProgresoArg.ERROR;
+                    if (totalCorreos > 0)
+                        prog.progreso = (int)((((float)correosEnviados) / ((float)totalCorreos)) * 100);
+                    else
+                        prog.progreso = 100;
+                    if (progresoCorreo != null)
+                        progresoCorreo(this, prog);
                 }
                 finally
                 {
@@ -379,7 +393,6 @@ namespace TorbeZa
 
             XDocument documentoXML = new XDocument(documentoDeclaracion, comentario, proceso);
             documentoXML.Save(carpetaAdjuntos + "\\log_correo_" + inicio.Year.ToString() + "_" + inicio.Month.ToString() + "_" + inicio.Day.ToString() + "_" + inicio.Hour.ToString() + "_" + inicio.Minute.ToString() + "_" + inicio.Second.ToString() + ".xml");
-            File.Delete(carpetaAdjuntos + "\\log_correo_" + inicio.Year.ToString() + "_" + inicio.Month.ToString() + "_" + inicio.Day.ToString() + "_" + inicio.Hour.ToString() + "_" + inicio.Minute.ToString() + "_" + inicio.Second.ToString() + ".xml");
         }
 
         public static void enviarCorreo(String toMail, String subjectMail, String bodyMail, String attachmentPath)
@@ -408,7 +421,7 @@ namespace TorbeZa
             smtpClient.Port = clientPort;
             smtpClient.Host = clientHost;
             smtpClient.EnableSsl = true;
-            smtpClient.Send(mm);
+            using (smtpClient) using (mm) smtpClient.Send(mm);
         }
     }
 }

@@ -427,7 +427,7 @@ namespace TorbeZa
                         try
                         {
                             CMS cmsTimestamp = new CMS(new MemoryStream(tsTokenRaw.RawData));
-                            RESULTADO_VERIFICACION resultadoTimestamp = cmsTimestamp.verificar(tsaUrl, tsaUsuario, tsaContraseña, true);
+                            RESULTADO_VERIFICACION resultadoTimestamp = cmsTimestamp.verificar(tsaUrl, tsaUsuario, tsaContraseña, verificarSoloIntegridad);
                             if (resultadoTimestamp != RESULTADO_VERIFICACION.VALIDO && resultadoTimestamp != RESULTADO_VERIFICACION.CERTIFICADO_EXPIRADO) return RESULTADO_VERIFICACION.TIMESTAMP_NO_CONFIABLE;
                         }
                         catch(Exception e)
@@ -445,9 +445,10 @@ namespace TorbeZa
                         else throw new System.Exception("Algoritmo timestamp no implementado");
                         if (!hashParaTimeStamp.ContainsKey(msGenretVer))
                         {
-                            streamSalida.Position = 0;
+                            Stream contenido = streamSalida != null ? streamSalida : new MemoryStream(signedCMS.ContentInfo.Content);
+                            contenido.Position = 0;
                             HashAlgorithm hashTipoTimestamp = HashAlgorithm.Create(msGenretVer);
-                            hashParaTimeStamp.Add(msGenretVer, hashTipoTimestamp.ComputeHash(streamSalida));
+                            hashParaTimeStamp.Add(msGenretVer, hashTipoTimestamp.ComputeHash(contenido));
                         }
                         if (!compararHash(hashParaTimeStamp[msGenretVer], ts.TimeStampInfo.TstInfo.MessageImprint.GetHashedMessage())) return RESULTADO_VERIFICACION.TIMESTAMP_NO_CORRESPONDE;
                         break;
@@ -577,7 +578,8 @@ namespace TorbeZa
                 string[] keyValue = item.Split('=');
                 if (keyValue.Length == 2)
                 {
-                    resultado.Add(keyValue[0], keyValue[1]);
+                    if (resultado.ContainsKey(keyValue[0])) resultado[keyValue[0]] += ", " + keyValue[1];
+                    else resultado.Add(keyValue[0], keyValue[1]);
                 }
             }
             return resultado;
@@ -944,7 +946,7 @@ namespace TorbeZa
                 signInfo.pCertInfo=certContexts[0].pCertInfo;
                 signInfo.hCryptProvOrhNCryptKey=hProv;
                 signInfo.dwKeySpec = (int)rsaFirma.CspKeyContainerInfo.KeyNumber;
-                signInfo.HashAlgorithm.pszObjId = "1.3.14.3.2.26";
+                signInfo.HashAlgorithm.pszObjId = "2.16.840.1.101.3.4.2.1";
 
                 if (!string.IsNullOrEmpty(tsaUrl))
                 {
@@ -1125,6 +1127,7 @@ namespace TorbeZa
                 signedCMS = new SignedCms();
                 signedCMS.Decode(reader.ReadBytes((int)streamEntrada.Length));
                 CmsSigner signer = new CmsSigner(certificado);
+                signer.DigestAlgorithm = new Oid("2.16.840.1.101.3.4.2.1");
                 signer.SignedAttributes.Add(new Pkcs9DocumentName(nombreDocumento));
                 if (!String.IsNullOrEmpty(descripcion)) signer.SignedAttributes.Add(new Pkcs9DocumentDescription(descripcion));
                 DateTime horaActual;

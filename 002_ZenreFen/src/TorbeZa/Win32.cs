@@ -101,6 +101,13 @@ namespace TorbeZa
             public IntPtr pbData;   // BYTE*
         };
         [StructLayout(LayoutKind.Sequential)]
+        public struct CRYPT_BIT_BLOB
+        {
+            public int cbData;
+            public IntPtr pbData;   // BYTE*
+            public int cUnusedBits;
+        };
+        [StructLayout(LayoutKind.Sequential)]
         public struct CMSG_SIGNED_ENCODE_INFO
         {
             public Int32 cbSize;
@@ -153,8 +160,7 @@ namespace TorbeZa
         public struct CRYPT_OBJID_BLOB
         {
             public UInt32 cbData;
-            [MarshalAs(UnmanagedType.LPArray, SizeParamIndex = (int)0)]
-            public byte[] pbData;
+            public IntPtr pbData;   // BYTE*
         }
         public delegate bool StreamOutputCallbackDelegate(IntPtr pvArg, IntPtr pbData, Int32 cbData, Boolean fFinal);
         [StructLayout(LayoutKind.Sequential)]
@@ -178,12 +184,13 @@ namespace TorbeZa
         {
             public Int32 dwIdChoice;
             public BLOB IssuerSerialNumberOrKeyIdOrHashId;
+            public BLOB SerialNumber; // CERT_ISSUER_SERIAL_NUMBER: el BLOB anterior es el Issuer
         }
         [StructLayout(LayoutKind.Sequential)]
         public struct CERT_PUBLIC_KEY_INFO
         {
             public CRYPT_ALGORITHM_IDENTIFIER Algorithm;
-            public BLOB PublicKey;
+            public CRYPT_BIT_BLOB PublicKey;
         }
         [StructLayout(LayoutKind.Sequential)]
         public struct CERT_INFO
@@ -196,10 +203,10 @@ namespace TorbeZa
             public FILETIME NotAfter;
             public BLOB Subject;
             public CERT_PUBLIC_KEY_INFO SubjectPublicKeyInfo;
-            public BLOB IssuerUniqueId;
-            public BLOB SubjectUniqueId;
+            public CRYPT_BIT_BLOB IssuerUniqueId;
+            public CRYPT_BIT_BLOB SubjectUniqueId;
             public Int32 cExtension;
-            public CERT_EXTENSION rgExtension;
+            public IntPtr rgExtension; // PCERT_EXTENSION
         }
 
         #endregion
