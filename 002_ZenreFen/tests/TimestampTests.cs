@@ -2,7 +2,6 @@ using System;
 using System.Diagnostics;
 using System.IO;
 using System.Net.Sockets;
-using System.Threading;
 using System.Security.Cryptography;
 using Org.BouncyCastle.Cms;
 using Org.BouncyCastle.Tsp;
