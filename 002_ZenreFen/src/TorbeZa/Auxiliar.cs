@@ -161,7 +161,7 @@ namespace TorbeZa
                     prog.archivo = documento;
                     prog.estado = ProgresoArg.FIRMANDO;
                     if (totalArchivos > 0)
-                        prog.progreso = (int)((((float)archivosProcesados) / ((float)totalArchivos)) * 100);
+                        prog.progreso = (int)((float)archivosProcesados / totalArchivos * 100);
                     else
                         prog.progreso = 100;
                     if (progresoFirma != null)
@@ -212,7 +212,7 @@ namespace TorbeZa
                     prog.archivo = documento;
                     prog.estado = ProgresoArg.FIRMADO;
                     if (totalArchivos > 0)
-                        prog.progreso = (int)((((float)archivosProcesados) / ((float)totalArchivos)) * 100);
+                        prog.progreso = (int)((float)archivosProcesados / totalArchivos * 100);
                     else
                         prog.progreso = 100;
                     if (progresoFirma != null)
@@ -229,7 +229,7 @@ namespace TorbeZa
                     prog.archivo = documento;
                     prog.estado = ProgresoArg.ERROR;
                     if (totalArchivos > 0)
-                        prog.progreso = (int)((((float)archivosProcesados) / ((float)totalArchivos)) * 100);
+                        prog.progreso = (int)((float)archivosProcesados / totalArchivos * 100);
                     else
                         prog.progreso = 100;
                     if (progresoFirma != null)
@@ -345,7 +345,7 @@ namespace TorbeZa
                     prog.archivo = archivoAdjuntoPath;
                     prog.estado = ProgresoArg.ENVIANDO;
                     if (totalCorreos > 0)
-                        prog.progreso = (int)((((float)correosEnviados) / ((float)totalCorreos)) * 100);
+                        prog.progreso = (int)((float)correosEnviados / totalCorreos * 100);
                     else
                         prog.progreso = 100;
                     if (progresoCorreo != null)
@@ -359,7 +359,7 @@ namespace TorbeZa
                     prog.archivo = archivoAdjuntoPath;
                     prog.estado = ProgresoArg.ENVIADO;
                     if (totalCorreos > 0)
-                        prog.progreso = (int)((((float)correosEnviados) / ((float)totalCorreos)) * 100);
+                        prog.progreso = (int)((float)correosEnviados / totalCorreos * 100);
                     else
                         prog.progreso = 100;
                     if (progresoCorreo != null)
@@ -375,7 +375,7 @@ namespace TorbeZa
                     prog.archivo = archivoAdjuntoPath;
                     prog.estado = ProgresoArg.ERROR;
                     if (totalCorreos > 0)
-                        prog.progreso = (int)((((float)correosEnviados) / ((float)totalCorreos)) * 100);
+                        prog.progreso = (int)((float)correosEnviados / totalCorreos * 100);
                     else
                         prog.progreso = 100;
                     if (progresoCorreo != null)

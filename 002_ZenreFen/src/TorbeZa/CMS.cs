@@ -249,10 +249,10 @@ namespace TorbeZa
                 } while (tamRestantePorLeer > 0);
 
                 int cbDecoded = 0;
-                result = Win32.CryptMsgGetParam(mensajeDecodificado,29,0,IntPtr.Zero,ref cbDecoded);
+                result = Win32.CryptMsgGetParam(mensajeDecodificado,Win32.CMSG_ENCODED_MESSAGE,0,IntPtr.Zero,ref cbDecoded);
                 if (!result) throw new Exception("CryptMsgGetParam error: "+Win32.getDescripcionError(Marshal.GetLastWin32Error()), new Win32Exception(Marshal.GetLastWin32Error()));
                 decoded = new byte[cbDecoded];
-                result = Win32.CryptMsgGetParam(mensajeDecodificado, 29, 0, decoded, ref cbDecoded);
+                result = Win32.CryptMsgGetParam(mensajeDecodificado, Win32.CMSG_ENCODED_MESSAGE, 0, decoded, ref cbDecoded);
                 if (!result) throw new Exception("CryptMsgGetParam error: " + Win32.getDescripcionError(Marshal.GetLastWin32Error()), new Win32Exception(Marshal.GetLastWin32Error()));
 
                 signedCMS = new SignedCms();
@@ -436,21 +436,21 @@ namespace TorbeZa
                             return RESULTADO_VERIFICACION.TIMESTAMP_ERROR_DE_VALIDACION;
                         }
                         string algoritmoMessageImprint = ts.TimeStampInfo.TstInfo.MessageImprint.HashAlgorithm.Algorithm.Id;
-                        string msGenretVer;
-                        if (algoritmoMessageImprint == Org.BouncyCastle.Tsp.TspAlgorithms.Sha1) msGenretVer = "SHA1";
-                        else if (algoritmoMessageImprint == Org.BouncyCastle.Tsp.TspAlgorithms.MD5) msGenretVer = "MD5";
-                        else if (algoritmoMessageImprint == Org.BouncyCastle.Tsp.TspAlgorithms.Sha256) msGenretVer = "SHA256";
-                        else if (algoritmoMessageImprint == Org.BouncyCastle.Tsp.TspAlgorithms.Sha384) msGenretVer = "SHA384";
-                        else if (algoritmoMessageImprint == Org.BouncyCastle.Tsp.TspAlgorithms.Sha512) msGenretVer = "SHA512";
+                        string algoritmoHash;
+                        if (algoritmoMessageImprint == Org.BouncyCastle.Tsp.TspAlgorithms.Sha1) algoritmoHash = "SHA1";
+                        else if (algoritmoMessageImprint == Org.BouncyCastle.Tsp.TspAlgorithms.MD5) algoritmoHash = "MD5";
+                        else if (algoritmoMessageImprint == Org.BouncyCastle.Tsp.TspAlgorithms.Sha256) algoritmoHash = "SHA256";
+                        else if (algoritmoMessageImprint == Org.BouncyCastle.Tsp.TspAlgorithms.Sha384) algoritmoHash = "SHA384";
+                        else if (algoritmoMessageImprint == Org.BouncyCastle.Tsp.TspAlgorithms.Sha512) algoritmoHash = "SHA512";
                         else throw new System.Exception("Algoritmo timestamp no implementado");
-                        if (!hashParaTimeStamp.ContainsKey(msGenretVer))
+                        if (!hashParaTimeStamp.ContainsKey(algoritmoHash))
                         {
                             Stream contenido = streamSalida != null ? streamSalida : new MemoryStream(signedCMS.ContentInfo.Content);
                             contenido.Position = 0;
-                            HashAlgorithm hashTipoTimestamp = HashAlgorithm.Create(msGenretVer);
-                            hashParaTimeStamp.Add(msGenretVer, hashTipoTimestamp.ComputeHash(contenido));
+                            HashAlgorithm hashTipoTimestamp = HashAlgorithm.Create(algoritmoHash);
+                            hashParaTimeStamp.Add(algoritmoHash, hashTipoTimestamp.ComputeHash(contenido));
                         }
-                        if (!compararHash(hashParaTimeStamp[msGenretVer], ts.TimeStampInfo.TstInfo.MessageImprint.GetHashedMessage())) return RESULTADO_VERIFICACION.TIMESTAMP_NO_CORRESPONDE;
+                        if (!compararHash(hashParaTimeStamp[algoritmoHash], ts.TimeStampInfo.TstInfo.MessageImprint.GetHashedMessage())) return RESULTADO_VERIFICACION.TIMESTAMP_NO_CORRESPONDE;
                         break;
                     }
                     break;
@@ -591,7 +591,7 @@ namespace TorbeZa
             cadena[0] = (Org.BouncyCastle.X509.X509Certificate)parser.ReadCertificate(cer.GetRawCertData());
             return cadena;
         }
-        private static byte[] FirmarHas(byte[] Datos, X509Certificate2 Certificado, string tsaURL, string tsaUsuario, string tsaContraseña)
+        private static byte[] FirmarHash(byte[] Datos, X509Certificate2 Certificado, string tsaURL, string tsaUsuario, string tsaContraseña)
         {
             	ContentInfo infoContenido = new ContentInfo(Datos);
 		        SignedCms cms = new SignedCms(infoContenido, false);
