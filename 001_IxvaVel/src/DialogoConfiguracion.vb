@@ -123,7 +123,6 @@ Public Class DialogoConfiguracion
     ''' </summary>
     Private Sub puertoProxy_TextChanged(sender As Object, e As EventArgs) Handles puertoProxy.TextChanged
         Try
-            Dim x As Integer = CInt(puertoProxy.Text)
             My.Settings.proxyPort = CInt(puertoProxy.Text)
             My.Settings.Save()
         Catch ex As Exception

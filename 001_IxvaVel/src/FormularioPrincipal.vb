@@ -454,7 +454,7 @@ Public Class FormularioPrincipal
         Dim os As FileStream = Nothing
         Dim cms As TorbeZa.CMS
         Dim selectedFiles As New List(Of String)
-        Dim condensador As ClaseProcesadora
+        Dim procesador As ClaseProcesadora
         Dim hilo As Threading.Thread
 
         Dim listaItems As IList
@@ -492,16 +492,16 @@ Public Class FormularioPrincipal
                             cms = New TorbeZa.CMS(ExpTree1.SelectedItem.Path + "\" + itemVerificar.SubItems(0).Text)
                             ' The temporary output goes to the application data folder, named
                             ' after the listed file with ".tmp" added.
-                            condensador = New ClaseProcesadora(cms, TIPO_PROCESO.verificar, itemVerificar, File.Open(rutaDirectorioAplicacion + itemVerificar.SubItems(0).Text + ".tmp", FileMode.Create), Nothing)
+                            procesador = New ClaseProcesadora(cms, TIPO_PROCESO.verificar, itemVerificar, File.Open(rutaDirectorioAplicacion + itemVerificar.SubItems(0).Text + ".tmp", FileMode.Create), Nothing)
                             ' With fast verification each signed file is processed on its own
                             ' thread and the loop moves on at once. Otherwise files are processed
                             ' one after another on this worker thread.
                             If My.Settings.verificacionRapida Then
-                                hilo = New Threading.Thread(AddressOf condensador.procesar)
+                                hilo = New Threading.Thread(AddressOf procesador.procesar)
                                 hilo.Priority = Threading.ThreadPriority.Lowest
                                 hilo.Start()
                             Else
-                                condensador.procesar()
+                                procesador.procesar()
                             End If
                         Else
                             ' Unsigned files are labelled by extension only, with no content
@@ -641,7 +641,7 @@ Public Class FormularioPrincipal
 
     End Sub
 
-    Private Sub ToolStripButton2_Click(sender As Object, e As EventArgs) Handles ToolStripCertificarWeb.Click
+    Private Sub ToolStripCertificarWeb_Click(sender As Object, e As EventArgs) Handles ToolStripCertificarWeb.Click
         Dim cw As DialogoCertificarWeb = New DialogoCertificarWeb
         cw.ShowDialog(Me)
     End Sub
