@@ -79,6 +79,8 @@ namespace ZenreFen.Tests
             Assert.Equal(RESULTADO_VERIFICACION.VALIDO, Verificar(cofirma));
             // Sin decode previo, verificar decodifica por su cuenta
             Assert.Equal(RESULTADO_VERIFICACION.VALIDO, new CMS(cofirma).verificar(null, null, null, true));
+            // Verificacion completa: tambien la cadena y la revocacion del certificado de la TSA
+            Assert.Equal(RESULTADO_VERIFICACION.VALIDO, new CMS(cofirma).verificar(null, null, null, false));
             var firmada = new SignedCms();
             firmada.Decode(File.ReadAllBytes(cofirma));
             Assert.Single(firmada.SignerInfos.Cast<SignerInfo>(), f => f.DigestAlgorithm.Value == "2.16.840.1.101.3.4.2.1");
@@ -88,7 +90,7 @@ namespace ZenreFen.Tests
         public void VerificarRechazaElSelloDeUnaTsaAutofirmada()
         {
             string certificado = Path.Combine(dir, "tsa.crt"), llave = Path.Combine(dir, "tsa.key");
-            Openssl($"req -x509 -newkey rsa:2048 -nodes -days 1 -subj /CN=TSA-Autofirmada -addext extendedKeyUsage=critical,timeStamping -keyout \"{llave}\" -out \"{certificado}\"");
+            Openssl($"req -x509 -newkey rsa:2048 -nodes -days 1 -subj /CN=TSA-Autofirmada -addext extendedKeyUsage=timeStamping -keyout \"{llave}\" -out \"{certificado}\"");
             string p7s = FirmarConOpenssl(), cofirma = p7s + ".co.p7s";
             using (Process tsa = Datos.IniciarTsa(3184, "TSA_CERT", certificado, "TSA_KEY", llave))
             {
